@@ -1,6 +1,5 @@
 Imports System.Windows.Forms
 Imports System.ServiceProcess
-Imports Interop.WindowsInstaller
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmExceptMessage

@@ -1,6 +1,5 @@
 Imports System.Windows.Forms
 Imports System.ServiceProcess
-Imports Interop.WindowsInstaller
 Imports System.Text
 
 Public Class frmExceptMessage

@@ -1,0 +1,1 @@
+-C "%ProductInstallPath%" "%AppPath%/Product.msi"
