@@ -511,14 +511,14 @@ Partial Public Class frmMain
                     Dialog.Dispose()
                 Else
 
-                    Dim strFile As Object = clsDirectory.App_Directory & "\" & XmlNode_Step4.SelectSingleNode("ListView/Item[@Name='" & strName & "']").Attributes.Item("Id").Value
+                    Dim strFile As Object = clsDirectory.App_Directory & "\" & XmlNode_Step4.SelectSingleNode("ListView/Item[@Name='" & strName & "']").Attributes("Id").Value
 
                     'コピー処理
                     Dim strTempFile As Object
                     ' The file named by the item's Id attribute is copied from App_Directory into
                     ' Temp_Directory with .bat added, overwriting any earlier copy. For example,
                     ' Id abc runs as Temp_Directory\abc.bat.
-                    strTempFile = clsDirectory.Temp_Directory & "\" & XmlNode_Step4.SelectSingleNode("ListView/Item[@Name='" & strName & "']").Attributes.Item("Id").Value & ".bat"
+                    strTempFile = clsDirectory.Temp_Directory & "\" & XmlNode_Step4.SelectSingleNode("ListView/Item[@Name='" & strName & "']").Attributes("Id").Value & ".bat"
                     File.Copy(strFile, strTempFile, True)
 
                     'フラグ 

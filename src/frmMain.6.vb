@@ -78,7 +78,7 @@ Partial Public Class frmMain
 
         Dim blnReturnInstalled As Boolean = False
 
-        Dim ProcessType As String = ProcessNd.Attributes.Item("Type").Value
+        Dim ProcessType As String = ProcessNd.Attributes("Type").Value
 
         If ProcessType = "SQLServer" Then
             ' Choosing an existing instance counts as installed and also sets blnNoInstall through
@@ -125,20 +125,20 @@ Partial Public Class frmMain
         Dim strErrNumber As String = ""
 
         Try
-            strType = ProcessNd.Attributes.Item("Type").Value
-            strExcCategory = ProcessNd.Attributes.Item("ExcCategory").Value
-            strId = ProcessNd.Attributes.Item("Id").Value
+            strType = ProcessNd.Attributes("Type").Value
+            strExcCategory = ProcessNd.Attributes("ExcCategory").Value
+            strId = ProcessNd.Attributes("Id").Value
             strFile = ""
-            If (Not ProcessNd.Attributes.Item("File") Is Nothing) Then
-                strFile = ProcessNd.Attributes.Item("File").Value
+            If (Not ProcessNd.Attributes("File") Is Nothing) Then
+                strFile = ProcessNd.Attributes("File").Value
             End If
             strExeName = ""
-            If Not IsNothing(ProcessNd.Attributes.Item("ExeName")) Then
-                strExeName = clsPs.ReplaceVariable(ProcessNd.Attributes.Item("ExeName").Value, dictVariableList)
+            If Not IsNothing(ProcessNd.Attributes("ExeName")) Then
+                strExeName = clsPs.ReplaceVariable(ProcessNd.Attributes("ExeName").Value, dictVariableList)
             End If
             ' ZipDevelopment must be present and parse as a Boolean on every step node, or the
             ' step ends in the Catch.
-            blnZipDevelopment = Boolean.Parse(ProcessNd.Attributes.Item("ZipDevelopment").Value)
+            blnZipDevelopment = Boolean.Parse(ProcessNd.Attributes("ZipDevelopment").Value)
             strFilepath = clsDirectory.App_Directory + "\" + strFile
             strCommand = clsDirectory.App_Directory + "\" + strId
 
@@ -172,8 +172,8 @@ Partial Public Class frmMain
                     If strMessage <> "" Then
                         ' A Fail ExitCode child with Message and Value attributes must exist on
                         ' the step node, or this line throws.
-                        strResult = clsPs.ReplaceVariable(ProcessNd.SelectSingleNode("ExitCode[@Result='Fail']").Attributes.Item("Message").Value, dictVariableList)
-                        strErrNumber = ProcessNd.SelectSingleNode("ExitCode[@Result='Fail']").Attributes.Item("Value").Value
+                        strResult = clsPs.ReplaceVariable(ProcessNd.SelectSingleNode("ExitCode[@Result='Fail']").Attributes("Message").Value, dictVariableList)
+                        strErrNumber = ProcessNd.SelectSingleNode("ExitCode[@Result='Fail']").Attributes("Value").Value
                         blnSuccess = False
                         clsFm.MessageShowWarning(strResult + strMessage, "警告 [StepExecution]")
                     Else
@@ -224,8 +224,8 @@ Partial Public Class frmMain
                             ret = newMethod.Invoke(newObject, New Object() {connServer})
                             If Not ret Is Nothing Then
                                 ' エラーが発生した場合
-                                strResult = clsPs.ReplaceVariable(ProcessNd.SelectSingleNode("ExitCode[@Result='Fail']").Attributes.Item("Message").Value, dictVariableList)
-                                strErrNumber = ProcessNd.SelectSingleNode("ExitCode[@Result='Fail']").Attributes.Item("Value").Value
+                                strResult = clsPs.ReplaceVariable(ProcessNd.SelectSingleNode("ExitCode[@Result='Fail']").Attributes("Message").Value, dictVariableList)
+                                strErrNumber = ProcessNd.SelectSingleNode("ExitCode[@Result='Fail']").Attributes("Value").Value
                                 blnSuccess = False
                                 clsFm.MessageShowWarning(strResult + ret.Message, "警告 [StepExecution]")
                             Else
@@ -245,8 +245,8 @@ Partial Public Class frmMain
 
                     If strMessage <> "" Then
                         ' エラーが発生した場合
-                        strResult = clsPs.ReplaceVariable(ProcessNd.SelectSingleNode("ExitCode[@Result='Fail']").Attributes.Item("Message").Value, dictVariableList)
-                        strErrNumber = ProcessNd.SelectSingleNode("ExitCode[@Result='Fail']").Attributes.Item("Value").Value
+                        strResult = clsPs.ReplaceVariable(ProcessNd.SelectSingleNode("ExitCode[@Result='Fail']").Attributes("Message").Value, dictVariableList)
+                        strErrNumber = ProcessNd.SelectSingleNode("ExitCode[@Result='Fail']").Attributes("Value").Value
                         blnSuccess = False
                         clsFm.MessageShowWarning(strResult + strMessage, "警告 [StepExecution]")
                     Else
@@ -264,8 +264,8 @@ Partial Public Class frmMain
 
                     If strMessage <> "" Then
                         ' エラーが発生した場合
-                        strResult = clsPs.ReplaceVariable(ProcessNd.SelectSingleNode("ExitCode[@Result='Fail']").Attributes.Item("Message").Value, dictVariableList)
-                        strErrNumber = ProcessNd.SelectSingleNode("ExitCode[@Result='Fail']").Attributes.Item("Value").Value
+                        strResult = clsPs.ReplaceVariable(ProcessNd.SelectSingleNode("ExitCode[@Result='Fail']").Attributes("Message").Value, dictVariableList)
+                        strErrNumber = ProcessNd.SelectSingleNode("ExitCode[@Result='Fail']").Attributes("Value").Value
                         blnSuccess = False
                         clsFm.MessageShowWarning(strResult + strMessage, "警告 [StepExecution]")
                     Else
@@ -300,8 +300,8 @@ Partial Public Class frmMain
 
                     If Message <> "" Then
 
-                        strResult = clsPs.ReplaceVariable(ProcessNd.SelectSingleNode("ExitCode[@Result='Fail']").Attributes.Item("Message").Value + "(" + Message + ")", dictVariableList)
-                        strErrNumber = ProcessNd.SelectSingleNode("ExitCode[@Result='Fail']").Attributes.Item("Value").Value
+                        strResult = clsPs.ReplaceVariable(ProcessNd.SelectSingleNode("ExitCode[@Result='Fail']").Attributes("Message").Value + "(" + Message + ")", dictVariableList)
+                        strErrNumber = ProcessNd.SelectSingleNode("ExitCode[@Result='Fail']").Attributes("Value").Value
                         blnSuccess = False
                         clsFm.MessageShowWarning(strResult + "(" + Message + ")", "警告 [StepExecution]")
                     Else
@@ -319,9 +319,9 @@ Partial Public Class frmMain
                 If blnVersionUp = False Then
                     blnCheck = False
                 Else
-                    If Not ProcessNd.Attributes.Item("TargetMaxVersion") Is Nothing Then
+                    If Not ProcessNd.Attributes("TargetMaxVersion") Is Nothing Then
 
-                        Dim strTarget As String = ProcessNd.Attributes.Item("TargetMaxVersion").Value
+                        Dim strTarget As String = ProcessNd.Attributes("TargetMaxVersion").Value
 
                         If strTarget <> "" And strDisplayVersion <> "" Then
                             ' Both versions need at least three dot-separated numeric parts. Fewer
@@ -376,7 +376,7 @@ Partial Public Class frmMain
                     Dim newMethod As MethodInfo
 
                     ' 指定のActionAppパスを得る
-                    Dim strActionAppPath As String = clsPs.ReplaceVariable(ProcessNd.Attributes.Item("RegistryDisplayName").Value, dictVariableList)
+                    Dim strActionAppPath As String = clsPs.ReplaceVariable(ProcessNd.Attributes("RegistryDisplayName").Value, dictVariableList)
 
                     ' コマンドの取得
                     Dim strUninstallCommand As String = ""
@@ -398,7 +398,7 @@ Partial Public Class frmMain
                     End If
 
                     If Message <> "" Then
-                        strResult = clsPs.ReplaceVariable(ProcessNd.SelectSingleNode("ExitCode[@Result='Fail']").Attributes.Item("Message").Value + "(" + Message + ")", dictVariableList)
+                        strResult = clsPs.ReplaceVariable(ProcessNd.SelectSingleNode("ExitCode[@Result='Fail']").Attributes("Message").Value + "(" + Message + ")", dictVariableList)
                         ' Uninstall failures always report -1, not the Fail ExitCode value.
                         strErrNumber = "-1"
                         blnSuccess = False
@@ -435,9 +435,9 @@ Partial Public Class frmMain
 
                 If strType = "SQLServer" Then
 
-                    If Not (ProcessNd.Attributes.Item("SQLServerSeparate") Is Nothing) Then
-                        If ProcessNd.Attributes.Item("SQLServerSeparate").Value = "True" Then
-                            strFilepath = clsDirectory.Temp_Directory + "\" + ProcessNd.Attributes.Item("File").Value
+                    If Not (ProcessNd.Attributes("SQLServerSeparate") Is Nothing) Then
+                        If ProcessNd.Attributes("SQLServerSeparate").Value = "True" Then
+                            strFilepath = clsDirectory.Temp_Directory + "\" + ProcessNd.Attributes("File").Value
                             If File.Exists(strFile) Then
                                 File.Delete(strFile)
                             End If
@@ -447,7 +447,7 @@ Partial Public Class frmMain
                     End If
 
                     ' Here the DLL comes from the DllName attribute, not from ExcCategory.
-                    Dim strCustomDLLInstNm = ProcessNd.Attributes.Item("DllName").Value
+                    Dim strCustomDLLInstNm = ProcessNd.Attributes("DllName").Value
 
                     Dim strDllPath As [Assembly] = dictCustomDllList.Item(strCustomDLLInstNm).Asm
                     Dim strDllName As String = dictCustomDllList.Item(strCustomDLLInstNm).Name.Replace(".dll", "")
@@ -471,8 +471,8 @@ Partial Public Class frmMain
                 ' The manual fallback happens only for a failed SQLServer step with
                 ' ManualStartup="True", and only if the user agrees.
                 If strType = "SQLServer" And blnSuccess = False Then
-                    If Not (ProcessNd.Attributes.Item("ManualStartup") Is Nothing) Then
-                        If ProcessNd.Attributes.Item("ManualStartup").Value = "True" Then
+                    If Not (ProcessNd.Attributes("ManualStartup") Is Nothing) Then
+                        If ProcessNd.Attributes("ManualStartup").Value = "True" Then
                             If clsFm.MessageShowQuestion("SQLSERVERの自動インストールに失敗しました。" + vbCrLf + "手動インストールに切り替えて、SQLSERVERのインストールを実行しますか？", "SQLSERVER手動インストール") Then
 
                                 ' The installer is started again with no arguments. Success then
@@ -480,7 +480,7 @@ Partial Public Class frmMain
                                 blnSuccess = clsPs.AppFileProcessStart(strFilepath, Nothing, ProcessWindowStyle.Normal, XmlNodeListExitCode, blnReboot, strResult, strErrNumber)
 
                                 If blnSuccess = True Then
-                                    Dim strCustomDLLInstNm As String = ProcessNd.Attributes.Item("DllName").Value
+                                    Dim strCustomDLLInstNm As String = ProcessNd.Attributes("DllName").Value
 
                                     Dim strDllPath As [Assembly] = dictCustomDllList.Item(strCustomDLLInstNm).Asm
                                     Dim strDllName As String = dictCustomDllList.Item(strCustomDLLInstNm).Name.Replace(".dll", "")
@@ -555,11 +555,11 @@ Partial Public Class frmMain
 
         ' Any architecture other than "x86" is compared with the x64 default.
         If clsPs.GetArchitecture = "x86" Then
-            If txtSQLSetupPath.Text <> clsPs.ReplaceVariable(xmlNdDefaultPath.Attributes.Item("x86").Value, dictVariableList) Then
+            If txtSQLSetupPath.Text <> clsPs.ReplaceVariable(xmlNdDefaultPath.Attributes("x86").Value, dictVariableList) Then
                 Path_strResult = " /INSTANCEDIR=" + """" + txtSQLSetupPath.Text.Replace("""", "") + """"
             End If
         Else
-            If txtSQLSetupPath.Text <> clsPs.ReplaceVariable(xmlNdDefaultPath.Attributes.Item("x64").Value, dictVariableList) Then
+            If txtSQLSetupPath.Text <> clsPs.ReplaceVariable(xmlNdDefaultPath.Attributes("x64").Value, dictVariableList) Then
                 Path_strResult = " /INSTANCEDIR=" + """" + txtSQLSetupPath.Text.Replace("""", "") + """"
             End If
         End If

@@ -6,10 +6,8 @@ Public Class StartTests
 
     <Fact>
     Public Sub MainFormShowsTitleStepsAndMsiVersion()
-        Using frm As New frmMain
-            frm.Show()
-            Application.DoEvents()
-
+        Using w As New Wizard()
+            Dim frm As frmMain = w.Form
             Dim strExeName As String = Path.GetFileNameWithoutExtension(Application.ExecutablePath).Replace("_", "")
             Assert.Equal("SampleProduct セットアップ [" & strExeName & "]", frm.Text)
             Assert.Equal("SampleProduct セットアップツール", frm.lblTopTitle.Text)
