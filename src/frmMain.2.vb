@@ -385,6 +385,7 @@ Partial Public Class frmMain
                 If objChildXmlNode.LocalName = "License" Then
                     'タイトル
                     gpbLicense.Text = clsPs.ReplaceVariable(objChildXmlNode.InnerText, dictVariableList)
+                    gpbLicense.Visible = True
                     'ライセンス種別情報に応じて設定を変更
                     If objChildXmlNode.Attributes("Type").Value = "Nothing" Then
                         'ライセンス設定なし

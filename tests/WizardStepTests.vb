@@ -1,0 +1,135 @@
+Imports System.IO
+Imports System.Xml
+Imports Set_upTool_4
+
+''' <summary>Step 2's Next (install path, system drive, write test, licence) and step 3's PC check.</summary>
+Public Class WizardStepTests
+    Implements IDisposable
+
+    Private Const Step1 As String = "Root/Interface/StepPanel/Step[@Number='1']"
+    Private Const Step2 As String = "Root/Interface/StepPanel/Step[@Number='2']"
+    Private Const Step3 As String = "Root/Interface/StepPanel/Step[@Number='3']"
+    Private Const Ndp As String = "SOFTWARE\Microsoft\NET Framework Setup\NDP\"
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Reg.Clear(Ndp & "v3.5", Ndp & "v4")
+    End Sub
+
+    <Fact>
+    Public Sub Step2NextChecksPathAndSystemDriveThenAppendsProductFolder()
+        Dim blnRefuseSystemDrive As Boolean = True
+        Using w As New Wizard(answer:=Function(f, text) If(text.Contains("システムドライブ") AndAlso blnRefuseSystemDrive, DialogResult.No, DialogResult.Yes))
+            Dim frm As frmMain = w.Form
+            w.ToStep2(Path.Combine(Wizard.AppDir, "target", "inst"))
+            Dim strPath As String = frm.txtSetupPath.Text
+
+            frm.txtSetupPath.Text = ""
+            frm.cmdNext.PerformClick()
+            Assert.True(w.Dialogs.Saw("SampleProductのインストール先が設定されていません。"))
+
+            ' The system drive (SystemDrive=/ here) is asked about, and No stays on step 2.
+            frm.txtSetupPath.Text = strPath
+            frm.cmdNext.PerformClick()
+            Wizard.Pump()
+            Assert.True(w.Dialogs.Saw("SampleProductのインストール先にシステムドライブが指定されています。"))
+            Assert.Equal(2, w.Field("intSelectStepNumber"))
+
+            frm.txtSetupPath.Text = "/proc/inst"
+            blnRefuseSystemDrive = False
+            frm.cmdNext.PerformClick()
+            Wizard.Pump()
+            Assert.True(w.Dialogs.Saw("SampleProductのインストール先に設定したフォルダに対して、書き込み権限がありません。"))
+
+            frm.txtSetupPath.Text = strPath
+            frm.cmdNext.PerformClick()
+            Wizard.Pump()
+            Assert.Equal(3, w.Field("intSelectStepNumber"))
+            Assert.Equal(strPath & "\SampleProduct", frm.txtSetupPath.Text)
+            Assert.True(Directory.Exists(Path.Combine(strPath, "SampleProduct")))
+
+            ' Previous goes back with no checks.
+            Dim intSeen As Integer = w.Dialogs.Seen.Count
+            frm.cmdPrevious.PerformClick()
+            Wizard.Pump()
+            Assert.Equal(2, w.Field("intSelectStepNumber"))
+            Assert.Equal(intSeen, w.Dialogs.Seen.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LicenceMustBeGivenInFileAndCodeMode()
+        Using w As New Wizard()
+            w.ToStep2()
+            w.Form.txtLicense.Text = ""
+            w.Form.cmdNext.PerformClick()
+            Wizard.Pump()
+            Assert.True(w.Dialogs.Saw("ライセンスファイルが未選択です。"))
+            w.Form.txtLicense.Text = Path.Combine(Wizard.AppDir, "missing.lns")
+            w.Form.cmdNext.PerformClick()
+            Wizard.Pump()
+            Assert.True(w.Dialogs.Saw("ライセンスファイルが存在しません。"))
+            Assert.Equal(2, w.Field("intSelectStepNumber"))
+        End Using
+        Using w As New Wizard(Sub(doc) Wizard.SetNode(doc, Step2 & "/License", "Type", "Code"))
+            Assert.False(w.Form.cmdSelectLicensePath.Visible)
+            w.ToStep2()
+            w.Form.txtLicense.Text = ""
+            w.Form.cmdNext.PerformClick()
+            Wizard.Pump()
+            Assert.True(w.Dialogs.Saw("ライセンス番号が未入力です。"))
+            Assert.Equal(2, w.Field("intSelectStepNumber"))
+        End Using
+    End Sub
+
+    Private Shared Function Row(ByVal type As String, ByVal name As String, ByVal target As String, Optional ByVal more As String = "") As String
+        Return String.Format("<Item Type=""{0}"" Name=""{1}"" TargetValue=""{2}"" Description=""OK"" NGDescription=""NG"" {3}/>", type, name, target, more)
+    End Function
+
+    Private Shared Function Cells(ByVal item As ListViewItem) As String()
+        Return item.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub Step3ChecksEveryTypeAgainstThisMachine()
+        Reg.SetKey(Ndp & "v3.5", "Install", 1)
+        Reg.SetKey(Ndp & "v3.5\1041", "Install", 1)
+        Dim rows As String = "<!-- a comment row -->" &
+            Row("Security", "権限", "Administrator") &
+            Row("OS", "OS", "Windows7@SP1;不明", "VisibleFalseOs=""Windows7 SP1""") &
+            Row("Architecture", "アーキテクチャ", "x64;x86") &
+            Row("Memory", "メモリ", "1@0") &
+            Row("SystemDrive", "システム(%SysDr%)", "10240@1") &
+            Row("InstallDrive", "インストール先(%Dr%)", "100") &
+            Row("SQLServerInstallDrive", "SQL(%SqlDr%)", "100@50") &
+            Row(".Net Framework", ".NET 3.5", "3.5") &
+            Row("JPN LanguagePack", ".NET 3.5 日本語", "3.5") &
+            Row("WindowsInstaller", "WindowsInstaller", "4.5") &
+            Row("Memory", "スキップ", "1", "VersionupSkip=""True""")
+        Using w As New Wizard(Sub(doc) doc.SelectSingleNode(Step3 & "/ListView").InnerXml = rows)
+            w.ToStep2()
+            w.Form.cmdNext.PerformClick()
+            Wizard.Pump()
+            Dim items = w.Form.lvwPcComposition.Items
+            Assert.Equal(11, items.Count)
+            Assert.Contains("Administrator", items(0).SubItems(1).Text)
+            Assert.Equal({"OS", "不明 ", "不明", "OK"}, Cells(items(1)))
+            Assert.Equal(If(IntPtr.Size = 8, "x64", "x86"), items(2).SubItems(1).Text)
+            Dim dblMemory As Double = Math.Ceiling(My.Computer.Info.TotalPhysicalMemory / 1024 / 1024)
+            Assert.Equal({"メモリ", dblMemory & "MB", "2MB", "OK"}, Cells(items(3)))
+            Assert.Equal("システム(/)", items(4).Text)
+            Assert.Equal("10GB", items(4).SubItems(2).Text)
+            Assert.Equal({"インストール先(/)", "0.1GB"}, {items(5).Text, items(5).SubItems(2).Text})
+            Assert.Equal("SQL(/)", items(6).Text)
+            Assert.Equal(".Net Framework3.5は、インストール済みです。", items(7).SubItems(1).Text)
+            Assert.Equal(".Net Framework3.5日本語 LanguagePackは、インストール済みです。", items(8).SubItems(1).Text)
+            Assert.Equal({"WindowsInstaller", "WindowsInstallerは、インストールされていません", "4.5", "NG"}, Cells(items(9)))
+            Assert.Equal(Color.Red, items(9).ForeColor)
+            Assert.Equal(Color.Blue, items(10).ForeColor)
+            Assert.Equal("診断の結果、問題がありました。赤字の項目を確認してください。", w.Form.lblPcComResult.Text)
+            Assert.Equal(Color.Red, w.Form.lblPcComResult.ForeColor)
+            Assert.False(w.Form.cmdNext.Enabled)
+            Assert.Equal("Error", w.Field("strStep3_Result"))
+        End Using
+    End Sub
+
+End Class
