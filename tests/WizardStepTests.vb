@@ -132,4 +132,67 @@ Public Class WizardStepTests
         End Using
     End Sub
 
+    ''' <summary>TargetValueCheck as SetListViewStep3 calls it: the result, RefValue and RefWarning.</summary>
+    Private Shared Function Check(ByVal w As Wizard, ByVal type As String, ByVal target As String, Optional ByVal category As String = "") As Object()
+        Dim args As Object() = {type, target, category, "", "", "", ""}
+        Dim blnOK As Boolean = w.Invoke("TargetValueCheck", args)
+        Return {blnOK, args(5), args(6)}
+    End Function
+
+    <Fact>
+    Public Sub MemoryAndDriveChecksHaveWarningBands()
+        Using w As New Wizard()
+            Dim m As Double = Math.Ceiling(My.Computer.Info.TotalPhysicalMemory / 1024 / 1024)
+            Assert.Equal({True, m & "MB", "警告"}, Check(w, "Memory", (m + 1) & "@" & (m - 1)))
+            ' At the minimum itself memory fails.
+            Assert.Equal({False, m & "MB", ""}, Check(w, "Memory", (m + 1) & "@" & m))
+            Assert.Equal({True, m & "MB", ""}, Check(w, "Memory", m.ToString()))
+
+            Dim f As Double = New DriveInfo("/").TotalFreeSpace / 1024 / 1024
+            Dim result As Object() = Check(w, "SystemDrive", Math.Floor(f * 4) & "@1")
+            Assert.Equal({True, "警告"}, {result(0), result(2)})
+            Assert.Matches("^\d+(\.\d)?GB$", CStr(result(1)))
+            Assert.Equal(False, Check(w, "SystemDrive", Math.Floor(f * 4) & "@" & Math.Floor(f * 2))(0))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OsRuleNeedsNameAndAtLeastTheServicePack()
+        Using w As New Wizard()
+            clsGlobal.MyOsVersionName = "Windows7"
+            clsGlobal.MyServicePackVersion = "SP1"
+            Assert.Equal({True, "Windows7 SP1", ""}, Check(w, "OS", "Windows7@SP1"))
+            Assert.Equal(False, Check(w, "OS", "Windows7@SP2")(0))
+            Assert.Equal(True, Check(w, "OS", "Windows8;Windows7")(0))
+            Assert.Equal(False, Check(w, "OS", "Windows8@SP1")(0))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DotNetCheckMatchesVersionAndCategory()
+        Reg.SetKey(Ndp & "v4\Full", "Install", 1)
+        Using w As New Wizard()
+            Assert.Equal({True, ".Net Framework4.0は、インストール済みです。", ""}, Check(w, ".Net Framework", "4.0", "Full"))
+            Assert.Equal({False, "インストールされていません", ""}, Check(w, ".Net Framework", "4.0", "Client"))
+            Assert.Equal(False, Check(w, ".Net Framework", "4.0")(0))
+            ' A newer version does not stand in for an older one.
+            Assert.Equal(False, Check(w, ".Net Framework", "3.5")(0))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StartUpAsksForDotNet35OnlyWhenMissing()
+        Dim startUp As Action(Of XmlDocument) = Sub(doc) Wizard.SetNode(doc, Step1 & "/CheckStartUpFramework35", Nothing, "True")
+        Dim closeDialog As Func(Of Form, String, DialogResult) = Function(f, text) If(TypeOf f Is frmDriveSelector, DialogResult.Cancel, DialogResult.Yes)
+        Using w As New Wizard(startUp, closeDialog)
+            Wizard.Pump(500)
+            Assert.True(w.Dialogs.Saw(".net framework3.5のインストール|"))
+        End Using
+        Reg.SetKey(Ndp & "v3.5", "Install", 1)
+        Using w As New Wizard(startUp, closeDialog)
+            Wizard.Pump(500)
+            Assert.Empty(w.Dialogs.Seen)
+        End Using
+    End Sub
+
 End Class
