@@ -601,13 +601,13 @@ Partial Public Class frmMain
             ' An entry of the form "OS@ver" matches when the OS names are equal and the entry's
             ' version is greater than or equal to the running one, after "SP" is removed. For
             ' example, "X@2" matches OS "X" at version "SP1", because 1 is less than or equal to
-            ' 2. Both versions must then parse as numbers.
+            ' 2. No service pack counts as 0, as in TargetValueCheck's OS rule.
             If CheckItem.IndexOf("@") > -1 Then
                 Dim arrCheckItem As String() = CheckItem.Split("@")
                 Dim strTargetOS As String = arrCheckItem(0).ToString
                 Dim strTargetVer As Double = Double.Parse(arrCheckItem(1).ToString.Replace("SP", ""))
 
-                Dim strOSVer As Double = Double.Parse(TargetValue2.Replace("SP", ""))
+                Dim strOSVer As Double = If(TargetValue2 = "", 0, Double.Parse(TargetValue2.Replace("SP", "")))
 
                 If strTargetOS = TargetValue1 And strTargetVer >= strOSVer Then
                     blnResult = True
