@@ -162,7 +162,7 @@ Partial Public Class frmMain
 #Region " タイトルのアイコンとテキストを設定する "
             If docSettingXml.SelectSingleNode("Root/Interface/pcbIconFile") IsNot Nothing Then
                 '画像モードでタイトルアイコンを設定する
-                Dim strImageFilePath As String = clsDirectory.App_Directory & "\" & docSettingXml.SelectSingleNode("Root/Interface/pcbIconFile").InnerText
+                Dim strImageFilePath As String = Path.Combine(clsDirectory.App_Directory, docSettingXml.SelectSingleNode("Root/Interface/pcbIconFile").InnerText)
                 pcbIcon.Image = Image.FromFile(strImageFilePath)
                 Dim strArrayPcbIconSize() As String = docSettingXml.SelectSingleNode("Root/Interface/pcbIconSize").InnerText.Split(",")
                 Dim intPcbIconSizeHeight As Integer = Integer.Parse(strArrayPcbIconSize(0).Trim)

@@ -36,7 +36,7 @@ Friend Class DialogWatcher
             handled.Add(frm)
             Dim strText As String = TextOf(frm)
             Seen.Add(frm.Text & "|" & strText)
-            If Environment.GetEnvironmentVariable("TEST_DIALOGS") IsNot Nothing Then Console.Error.WriteLine("DIALOG " & Seen.Last())
+            If Environment.GetEnvironmentVariable("TEST_DIALOGS") IsNot Nothing Then Console.Error.WriteLine("DIALOG " & frm.GetType().FullName & " " & Seen.Last())
             Dim result As DialogResult = DialogResult.Yes
             If answer IsNot Nothing Then result = answer(frm, strText)
             If result = DialogResult.None Then Continue For
@@ -46,6 +46,37 @@ Friend Class DialogWatcher
             End If
             frm.DialogResult = result
         Next
+    End Sub
+
+    ''' <summary>Picks the folder or file in the framework's folder or file dialog; the answer presses OK.</summary>
+    Public Shared Function Choose(ByVal frm As Form, ByVal strPath As String) As DialogResult
+        Dim fi As FieldInfo = frm.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim owner As Object = fi.GetValue(frm)
+        If TypeOf owner Is FolderBrowserDialog Then CType(owner, FolderBrowserDialog).SelectedPath = strPath
+        If TypeOf owner Is FileDialog Then
+            ' Typed into the file name box, then the Open or Save button.
+            Dim t As Type = GetType(FileDialog)
+            Later(frm, Sub()
+                           CType(t.GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(owner), ComboBox).Text = strPath
+                           t.GetMethod("OnClickOpenSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(owner, {Nothing, EventArgs.Empty})
+                       End Sub)
+            Return DialogResult.None
+        End If
+        Return DialogResult.OK
+    End Function
+
+    Public Shared Function IsFileOrFolderDialog(ByVal frm As Form) As Boolean
+        Return frm.GetType().FullName = "System.Windows.Forms.CommonDialog+DialogForm"
+    End Function
+
+    ''' <summary>Runs what a user does in a dialog once the timer's tick is over, so a dialog it opens is answered too.</summary>
+    Public Shared Sub Later(ByVal frm As Form, ByVal action As Action)
+        Dim once As New Timer With {.Interval = 10}
+        AddHandler once.Tick, Sub()
+                                  once.Dispose()
+                                  action()
+                              End Sub
+        once.Start()
     End Sub
 
     Public Function Saw(ByVal part As String) As Boolean

@@ -11,7 +11,7 @@ cd "$out"
 rm -rf registry && mkdir registry
 log=$(mktemp)
 set +e
-MONO_REGISTRY_PATH="$out/registry" SystemDrive=/ MONO_IOMAP=all xvfb-run -a -s "-screen 0 1280x1024x24" \
+MONO_REGISTRY_PATH="$out/registry" SystemDrive=/ MONO_IOMAP=all timeout 1800 xvfb-run -a -s "-screen 0 1280x1024x24" \
   mono xunit.console.exe SetupTool4.Tests.dll -parallel none -noshadow "$@" 2>&1 | tee "$log"
 rc=${PIPESTATUS[0]}
 set -e
