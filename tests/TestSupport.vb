@@ -118,7 +118,11 @@ Friend Class Wizard
         If Environment.GetEnvironmentVariable("TEST_DIALOGS") IsNot Nothing Then doc.Save(strPath & ".last")
         Dialogs = New DialogWatcher(answer)
         Form = New frmMain
-        Form.Show()
+        Try
+            Form.Show()
+        Catch ex As ObjectDisposedException
+            ' Load ended the program (Application.Exit) before its own Show.
+        End Try
         Pump()
     End Sub
 
@@ -172,9 +176,11 @@ Friend Class Wizard
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        SetField("blnChanged", False)
-        SetField("blnSuccess", True)
-        If Not Form.IsDisposed Then Form.Close()
+        If Not Form.IsDisposed Then
+            SetField("blnChanged", False)
+            SetField("blnSuccess", True)
+            Form.Close()
+        End If
         Form.Dispose()
         If Environment.GetEnvironmentVariable("TEST_DIALOGS") IsNot Nothing Then Console.Error.WriteLine(String.Join(vbLf, Dialogs.Seen))
         Dialogs.Dispose()

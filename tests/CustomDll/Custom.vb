@@ -57,7 +57,7 @@ Public Class Custom
 
     Public Function GetInstalledInstance(ByVal installPath As String) As String
         Note("GetInstalledInstance " & installPath)
-        Return "SQL2019"
+        Return "SQLEXPRESS"
     End Function
 
 End Class
