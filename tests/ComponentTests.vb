@@ -32,10 +32,7 @@ Public Class ComponentTests
 
     Private Shared Sub ToStep4(ByVal w As Wizard)
         w.ToStep2()
-        w.Form.cmdNext.PerformClick()
-        Wizard.Pump()
-        w.Form.cmdNext.PerformClick()
-        Wizard.Pump()
+        w.NextStep(2)
     End Sub
 
     <Fact>

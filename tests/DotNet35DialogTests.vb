@@ -28,10 +28,7 @@ Public Class DotNet35DialogTests
 
     Private Sub ToStep4AndInstall(ByVal w As Wizard)
         w.ToStep2()
-        For i As Integer = 1 To 2
-            w.Form.cmdNext.PerformClick()
-            Wizard.Pump()
-        Next
+        w.NextStep(2)
         Assert.Equal("未設定", w.Form.lvwComponent.Items(0).Text)
         LinkBatch()
         w.Form.cmdStartComponent.PerformClick()

@@ -153,12 +153,7 @@ Public Class SetupTests
             w.ToStep2()
             w.Form.txtSQLSetupPath.Text = Path.Combine(Wizard.AppDir, "target", "SQLServer")
             w.Form.txtSQLSetupFilePath.Text = strSsi
-            w.Form.cmdNext.PerformClick()
-            Wizard.Pump()
-            w.Form.cmdNext.PerformClick()
-            Wizard.Pump()
-            w.Form.cmdNext.PerformClick()
-            Wizard.Pump()
+            w.NextStep(3)
             w.RunStep5()
             Dim results As String() = w.Form.lvwProgress.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & ":" & i.SubItems(3).Text).ToArray()
             Assert.Equal({"成功:正常完了", "成功:正常完了", "成功:正常完了", "成功:正常完了", "スキップ:実行対象外", "スキップ:実行対象外", "成功:正常完了"}, results)

@@ -48,8 +48,7 @@ Public Class SqlServerTests
             Assert.Equal("SQL Server (SQLEXPRESS)　[MSSQL$SQLEXPRESS]", frm.cmbInstance.Text)
 
             w.ToStep2()
-            frm.cmdNext.PerformClick()
-            Wizard.Pump()
+            w.NextStep()
             Assert.Equal(3, w.Field("intSelectStepNumber"))
             Assert.Equal("SQLEXPRESS", CType(w.Field("dictVariableList"), Dictionary(Of String, String))("%SetInstanceName%"))
         End Using
@@ -85,8 +84,7 @@ Public Class SqlServerTests
     Public Sub NoSelectableInstanceLocksNextAndPrevious()
         Reg.Clear(Reg.Services & "MSSQL$SQLEXPRESS")
         Using w As New Wizard(Sql("Select"))
-            w.Form.cmdNext.PerformClick()
-            Wizard.Pump()
+            w.NextStep()
             Assert.True(w.Dialogs.Saw("指定のSQLServerのインスタンスがありません。"))
             Assert.False(w.Form.cmdNext.Enabled)
             Assert.False(w.Form.cmdPrevious.Enabled)
@@ -106,25 +104,21 @@ Public Class SqlServerTests
 
             ' /proc is not writable, even for root.
             frm.txtSQLSetupPath.Text = "/proc/SQLServer"
-            frm.cmdNext.PerformClick()
-            Wizard.Pump()
+            w.NextStep()
             Assert.True(w.Dialogs.Saw("SQLServerのインストール先に設定したフォルダに対して、書き込み権限がありません。"))
 
             frm.txtSQLSetupPath.Text = Path.Combine(Wizard.AppDir, "target", "sql")
-            frm.cmdNext.PerformClick()
-            Wizard.Pump()
+            w.NextStep()
             Assert.True(w.Dialogs.Saw("MicrosoftSQLServerファイルの参照が未設定です。"))
 
             frm.txtSQLSetupFilePath.Text = Path.Combine(Wizard.AppDir, "setup.zip")
-            frm.cmdNext.PerformClick()
-            Wizard.Pump()
+            w.NextStep()
             Assert.True(w.Dialogs.Saw("「.ssi」の拡張子のファイルを設定してください。"))
 
             frm.rgbSelectInstance.Checked = True
             Wizard.Pump()
             frm.cmbInstance.SelectedIndex = -1
-            frm.cmdNext.PerformClick()
-            Wizard.Pump()
+            w.NextStep()
             Assert.True(w.Dialogs.Saw("SQLServerのインスタンスが未選択です。"))
             Assert.Equal(2, w.Field("intSelectStepNumber"))
         End Using
@@ -149,8 +143,7 @@ Public Class SqlServerTests
         ' LocalSystem passes; the connection finds no SQL Server here and the row says so.
         Using w As New Wizard(Step3Rows("SQLEXPRESS"))
             w.ToStep2()
-            w.Form.cmdNext.PerformClick()
-            Wizard.Pump()
+            w.NextStep()
             Dim rows = w.Form.lvwPcComposition.Items
             Assert.Equal({"サービス", "LocalSystem", "", "OK"}, RowTexts(rows(0)))
             Assert.Equal(Color.Blue, rows(0).ForeColor)
@@ -162,8 +155,7 @@ Public Class SqlServerTests
         ' Another account warns; the service is there, so only the connection fails.
         Using w As New Wizard(Step3Rows("OTHER"))
             w.ToStep2()
-            w.Form.cmdNext.PerformClick()
-            Wizard.Pump()
+            w.NextStep()
             Dim row As ListViewItem = w.Form.lvwPcComposition.Items(0)
             Assert.Equal("NT Service\MSSQL$OTHER", row.SubItems(1).Text)
             Assert.Equal(Color.Orange, row.ForeColor)
@@ -171,8 +163,7 @@ Public Class SqlServerTests
         ' No service key: both rows fail.
         Using w As New Wizard(Step3Rows("MISSING"))
             w.ToStep2()
-            w.Form.cmdNext.PerformClick()
-            Wizard.Pump()
+            w.NextStep()
             Dim rows = w.Form.lvwPcComposition.Items
             Assert.Equal({"サービス", "対象サービスがありません", "", "NG"}, RowTexts(rows(0)))
             Assert.Equal("SQLServerのサービスが存在しません", rows(1).SubItems(3).Text)

@@ -36,7 +36,6 @@ Friend Class DialogWatcher
             handled.Add(frm)
             Dim strText As String = TextOf(frm)
             Seen.Add(frm.Text & "|" & strText)
-            If Environment.GetEnvironmentVariable("TEST_DIALOGS") IsNot Nothing Then Console.Error.WriteLine("DIALOG " & frm.GetType().FullName & " " & Seen.Last())
             Dim result As DialogResult = DialogResult.Yes
             If answer IsNot Nothing Then result = answer(frm, strText)
             If result = DialogResult.None Then Continue For
@@ -115,7 +114,6 @@ Friend Class Wizard
         doc.LoadXml(strShipped)
         If edit IsNot Nothing Then edit(doc)
         doc.Save(strPath)
-        If Environment.GetEnvironmentVariable("TEST_DIALOGS") IsNot Nothing Then doc.Save(strPath & ".last")
         Dialogs = New DialogWatcher(answer)
         Form = New frmMain
         Try
@@ -148,10 +146,17 @@ Friend Class Wizard
         Return GetType(frmMain).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(Form, args)
     End Function
 
+    ''' <summary>Presses Next, times times, letting the UI run after each.</summary>
+    Public Sub NextStep(Optional ByVal times As Integer = 1)
+        For i As Integer = 1 To times
+            Form.cmdNext.PerformClick()
+            Pump()
+        Next
+    End Sub
+
     ''' <summary>Step 1 to step 2, and the step 2 fields the licence check and the install path need.</summary>
     Public Sub ToStep2(Optional ByVal strInstallPath As String = Nothing)
-        Form.cmdNext.PerformClick()
-        Pump()
+        NextStep()
         ' The write test walks up to the deepest existing folder, here "target".
         Directory.CreateDirectory(Path.Combine(AppDir, "target"))
         Form.txtSetupPath.Text = If(strInstallPath, Path.Combine(AppDir, "target", "SampleProduct"))
@@ -161,10 +166,7 @@ Friend Class Wizard
     ''' <summary>On through steps 2, 3 and 4 with the shipped checks, to step 5.</summary>
     Public Sub ToStep5()
         ToStep2()
-        For i As Integer = 1 To 3
-            Form.cmdNext.PerformClick()
-            Pump()
-        Next
+        NextStep(3)
         Assert.Equal(5, Field("intSelectStepNumber"))
     End Sub
 
@@ -182,7 +184,6 @@ Friend Class Wizard
             Form.Close()
         End If
         Form.Dispose()
-        If Environment.GetEnvironmentVariable("TEST_DIALOGS") IsNot Nothing Then Console.Error.WriteLine(String.Join(vbLf, Dialogs.Seen))
         Dialogs.Dispose()
         File.WriteAllText(Path.Combine(AppDir, "Setting.xml"), strShipped)
     End Sub

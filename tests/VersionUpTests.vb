@@ -60,21 +60,16 @@ Public Class VersionUpTests
             Assert.True(frm.txtSetupPath.ReadOnly)
             Assert.False(frm.cmdSelectSetupPath.Enabled)
 
-            frm.cmdNext.PerformClick()
-            Wizard.Pump()
+            w.NextStep()
             frm.txtLicense.Text = Path.Combine(Wizard.AppDir, "Setting.xml")
-            frm.cmdNext.PerformClick()
-            Wizard.Pump()
+            w.NextStep()
             ' No system-drive question on a version-up; the SQL row is left out and the skip row is 対象外.
             Assert.False(w.Dialogs.Saw("システムドライブ"))
             Dim rows = frm.lvwPcComposition.Items.Cast(Of ListViewItem).ToList()
             Assert.Equal(6, rows.Count)
             Assert.Equal({"スキップ", "対象外"}, {rows(5).Text, rows(5).SubItems(1).Text})
 
-            frm.cmdNext.PerformClick()
-            Wizard.Pump()
-            frm.cmdNext.PerformClick()
-            Wizard.Pump()
+            w.NextStep(2)
             w.RunStep5()
             Assert.Equal({"成功", "成功", "成功"}, frm.lvwProgress.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
             Assert.Equal({"FileBackup " & strInstalled, "UnInstall SampleProduct remove", "CreateShortcut " & strInstalled},

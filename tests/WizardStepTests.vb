@@ -29,20 +29,17 @@ Public Class WizardStepTests
 
             ' The system drive (SystemDrive=/ here) is asked about, and No stays on step 2.
             frm.txtSetupPath.Text = strPath
-            frm.cmdNext.PerformClick()
-            Wizard.Pump()
+            w.NextStep()
             Assert.True(w.Dialogs.Saw("SampleProductのインストール先にシステムドライブが指定されています。"))
             Assert.Equal(2, w.Field("intSelectStepNumber"))
 
             frm.txtSetupPath.Text = "/proc/inst"
             blnRefuseSystemDrive = False
-            frm.cmdNext.PerformClick()
-            Wizard.Pump()
+            w.NextStep()
             Assert.True(w.Dialogs.Saw("SampleProductのインストール先に設定したフォルダに対して、書き込み権限がありません。"))
 
             frm.txtSetupPath.Text = strPath
-            frm.cmdNext.PerformClick()
-            Wizard.Pump()
+            w.NextStep()
             Assert.Equal(3, w.Field("intSelectStepNumber"))
             Assert.Equal(strPath & "\SampleProduct", frm.txtSetupPath.Text)
             Assert.True(Directory.Exists(Path.Combine(strPath, "SampleProduct")))
@@ -61,12 +58,10 @@ Public Class WizardStepTests
         Using w As New Wizard()
             w.ToStep2()
             w.Form.txtLicense.Text = ""
-            w.Form.cmdNext.PerformClick()
-            Wizard.Pump()
+            w.NextStep()
             Assert.True(w.Dialogs.Saw("ライセンスファイルが未選択です。"))
             w.Form.txtLicense.Text = Path.Combine(Wizard.AppDir, "missing.lns")
-            w.Form.cmdNext.PerformClick()
-            Wizard.Pump()
+            w.NextStep()
             Assert.True(w.Dialogs.Saw("ライセンスファイルが存在しません。"))
             Assert.Equal(2, w.Field("intSelectStepNumber"))
         End Using
@@ -74,8 +69,7 @@ Public Class WizardStepTests
             Assert.False(w.Form.cmdSelectLicensePath.Visible)
             w.ToStep2()
             w.Form.txtLicense.Text = ""
-            w.Form.cmdNext.PerformClick()
-            Wizard.Pump()
+            w.NextStep()
             Assert.True(w.Dialogs.Saw("ライセンス番号が未入力です。"))
             Assert.Equal(2, w.Field("intSelectStepNumber"))
         End Using
@@ -107,8 +101,7 @@ Public Class WizardStepTests
             Row("Memory", "スキップ", "1", "VersionupSkip=""True""")
         Using w As New Wizard(Sub(doc) doc.SelectSingleNode(Step3 & "/ListView").InnerXml = rows)
             w.ToStep2()
-            w.Form.cmdNext.PerformClick()
-            Wizard.Pump()
+            w.NextStep()
             Dim items = w.Form.lvwPcComposition.Items
             Assert.Equal(11, items.Count)
             Assert.Contains("Administrator", items(0).SubItems(1).Text)
