@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Text
 Imports System.Xml
 Imports ICSharpCode.SharpZipLib.Zip
 Imports Set_upTool_4
@@ -77,6 +78,25 @@ Public Class SetupTests
             Assert.Equal(6, w.Field("intSelectStepNumber"))
             Assert.Equal("SampleProduct のセットアップが完了しました。", w.Form.lblStep6SuccessMessage.Text)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub ZippedCommandFileIsUnpackedIntoTempAndUsed()
+        ' A GZip copy of the command file beside the program wins over the plain one.
+        Using gz As New IO.Compression.GZipStream(File.Create(Path.Combine(Wizard.AppDir, "ProductMsi.cmd.zip")), IO.Compression.CompressionMode.Compress)
+            Dim bytes As Byte() = Encoding.UTF8.GetBytes("-C ""%ProductInstallPath%/zipped"" ""%AppPath%/Product.msi""")
+            gz.Write(bytes, 0, bytes.Length)
+        End Using
+        Try
+            Using w As New Wizard(Setup(msi:=Sub(msi) msi.SetAttribute("ZipDevelopment", "True")))
+                w.ToStep5()
+                w.RunStep5()
+                Assert.True(File.Exists(Path.Combine(strInstall, "zipped", "Program Files", "SampleProduct", "Product.txt")))
+                Assert.True(File.Exists(Path.Combine(clsDirectory.Temp_Directory, "ProductMsi.cmd")))
+            End Using
+        Finally
+            File.Delete(Path.Combine(Wizard.AppDir, "ProductMsi.cmd.zip"))
+        End Try
     End Sub
 
     <Fact>
@@ -168,6 +188,25 @@ Public Class SetupTests
         doc.LoadXml(xml)
         Return doc.DocumentElement
     End Function
+
+    <Fact>
+    Public Sub FailedSqlServerInstallOffersManualInstall()
+        File.WriteAllText(Path.Combine(Wizard.AppDir, "sql.cmd"), "-c ""exit 3""")
+        Dim items As String = "<Item Name=""SQL Server"" Type=""SQLServer"" ExcCategory=""App"" Id=""sql.cmd"" ExeName=""sh"" DllName=""Custom"" ManualStartup=""True"" ZipDevelopment=""False"" VersionUpSkip=""False""><ExitCode Value=""0"" Result=""Success"" /></Item>"
+        Dim sql As Action(Of XmlDocument) =
+            Sub(doc)
+                Wizard.SetNode(doc, Step2 & "/SQLSetupPathDescription", "Visible", "True")
+                Wizard.SetNode(doc, Step2 & "/SQLTargetOS", Nothing, "不明")
+            End Sub
+        Using w As New Wizard(Setup(items, more:=sql), Function(f, text) If(text.Contains("手動インストール"), DialogResult.No, DialogResult.Yes))
+            w.ToStep2()
+            w.Form.txtSQLSetupPath.Text = Path.Combine(Wizard.AppDir, "target", "SQLServer")
+            w.NextStep(3)
+            w.RunStep5()
+            Assert.True(w.Dialogs.Saw("SQLSERVERの自動インストールに失敗しました。" & vbCrLf & "手動インストールに切り替えて、SQLSERVERのインストールを実行しますか？"))
+            Assert.Equal({"失敗", "エラー終了 (No.3)エラーが発生しました。実行状況ログファイルを出力してご確認ください。"}, {w.Form.lvwProgress.Items(0).Text, w.Form.lvwProgress.Items(0).SubItems(3).Text})
+        End Using
+    End Sub
 
     <Fact>
     Public Sub UnInstallRunsOnlyOnVersionUpBelowTargetMaxVersion()
