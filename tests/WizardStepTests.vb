@@ -179,7 +179,8 @@ Public Class WizardStepTests
         Dim closeDialog As Func(Of Form, String, DialogResult) = Function(f, text) If(TypeOf f Is frmDriveSelector, DialogResult.Cancel, DialogResult.Yes)
         Using w As New Wizard(startUp, closeDialog)
             Wizard.Pump(500)
-            Assert.True(w.Dialogs.Saw(".net framework3.5のインストール|"))
+            ' The question needs Windows 8 or later by WMI's version, which here is the kernel's.
+            Assert.Equal(clsPs.CheckAboveOsVersion_SystemManagement(6, 2), w.Dialogs.Saw(".net framework3.5のインストール|"))
         End Using
         Reg.SetKey(Ndp & "v3.5", "Install", 1)
         Using w As New Wizard(startUp, closeDialog)
