@@ -6,7 +6,6 @@ Imports Set_upTool_4
 Public Class ComponentTests
     Implements IDisposable
 
-    Private Const Step4 As String = "Root/Interface/StepPanel/Step[@Number='4']"
     Private Const Ndp As String = "SOFTWARE\Microsoft\NET Framework Setup\NDP\"
     Private ReadOnly strMarker As String = Path.Combine(Wizard.AppDir, "component.out")
 
@@ -27,7 +26,7 @@ Public Class ComponentTests
     End Function
 
     Private Shared Function Components(ByVal xml As String) As Action(Of XmlDocument)
-        Return Sub(doc) doc.SelectSingleNode(Step4 & "/ListView").InnerXml = xml
+        Return Sub(doc) doc.SelectSingleNode(Wizard.StepNode(4) & "/ListView").InnerXml = xml
     End Function
 
     Private Shared Sub ToStep4(ByVal w As Wizard)

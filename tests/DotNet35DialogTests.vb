@@ -5,13 +5,12 @@ Imports Set_upTool_4
 ''' <summary>The .NET Framework 3.5 dialog as step 4's install button opens it.</summary>
 Public Class DotNet35DialogTests
 
-    Private Const Step4 As String = "Root/Interface/StepPanel/Step[@Number='4']"
     Private ReadOnly strSource As String = Path.Combine(Wizard.AppDir, "target", "sxs")
     Private ReadOnly strBatch As String = Path.Combine(Wizard.AppDir, "target", "dism.bat")
 
     ''' <summary>The 3.5 component, missing here, whose ExitCode nodes the dialog maps Dism's result with.</summary>
     Private Shared Sub Net35(ByVal doc As XmlDocument, ByVal exitCodes As String)
-        doc.SelectSingleNode(Step4 & "/ListView").InnerXml =
+        doc.SelectSingleNode(Wizard.StepNode(4) & "/ListView").InnerXml =
             "<Item Type="".Net Framework"" Name="".Net Framework 3.5"" TargetValue=""3.5"" TargetCategory="""" ExcCategory=""Cmd"" Id=""net35.cmd"" ZipDevelopment=""False"">" &
             "<Condition Architecture=""ANY"" OS=""ANY"" />" & exitCodes & "</Item>"
     End Sub

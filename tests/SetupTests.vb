@@ -8,8 +8,6 @@ Imports Set_upTool_4
 Public Class SetupTests
     Implements IDisposable
 
-    Private Const Step2 As String = "Root/Interface/StepPanel/Step[@Number='2']"
-    Private Const Step5 As String = "Root/Interface/StepPanel/Step[@Number='5']"
     Private ReadOnly strInstall As String = Path.Combine(Wizard.AppDir, "target", "SampleProduct")
 
     Public Sub New()
@@ -33,12 +31,12 @@ Public Class SetupTests
     Private Shared Function Setup(Optional ByVal items As String = "", Optional ByVal msi As Action(Of XmlElement) = Nothing,
                                   Optional ByVal more As Action(Of XmlDocument) = Nothing) As Action(Of XmlDocument)
         Return Sub(doc)
-                   Dim step5Node As XmlNode = doc.SelectSingleNode(Step5)
+                   Dim step5Node As XmlNode = doc.SelectSingleNode(Wizard.StepNode(5))
                    Dim master As XmlElement = doc.CreateElement("SetMasterFile")
                    master.InnerText = "master.dat"
                    step5Node.AppendChild(master)
                    doc.SelectSingleNode("Root/CustomDll").InnerXml = "<Item Name=""SampleCustom"" ClassName=""Custom"" />"
-                   Dim product As XmlElement = doc.SelectSingleNode(Step5 & "/ListView/Item")
+                   Dim product As XmlElement = doc.SelectSingleNode(Wizard.StepNode(5) & "/ListView/Item")
                    If msi IsNot Nothing Then msi(product)
                    Dim fragment As XmlDocumentFragment = doc.CreateDocumentFragment()
                    fragment.InnerXml = items
@@ -165,9 +163,9 @@ Public Class SetupTests
             "<Item Name=""アンインストール"" Type=""UnInstall"" ExcCategory=""Custom"" Id=""UnInstall"" File=""uninstall.cmd"" RegistryDisplayName=""%ProductName%"" ZipDevelopment=""False"" VersionUpSkip=""False"" />"
         Dim sql As Action(Of XmlDocument) =
             Sub(doc)
-                Wizard.SetNode(doc, Step2 & "/SQLSetupPathDescription", "Visible", "True")
-                Wizard.SetNode(doc, Step2 & "/SQLTargetOS", Nothing, "不明")
-                Wizard.SetNode(doc, Step2 & "/SQLFileDescription", "Visible", "True")
+                Wizard.SetNode(doc, Wizard.StepNode(2) & "/SQLSetupPathDescription", "Visible", "True")
+                Wizard.SetNode(doc, Wizard.StepNode(2) & "/SQLTargetOS", Nothing, "不明")
+                Wizard.SetNode(doc, Wizard.StepNode(2) & "/SQLFileDescription", "Visible", "True")
             End Sub
         Using w As New Wizard(Setup(items, more:=sql))
             w.ToStep2()
@@ -195,8 +193,8 @@ Public Class SetupTests
         Dim items As String = "<Item Name=""SQL Server"" Type=""SQLServer"" ExcCategory=""App"" Id=""sql.cmd"" ExeName=""sh"" DllName=""Custom"" ManualStartup=""True"" ZipDevelopment=""False"" VersionUpSkip=""False""><ExitCode Value=""0"" Result=""Success"" /></Item>"
         Dim sql As Action(Of XmlDocument) =
             Sub(doc)
-                Wizard.SetNode(doc, Step2 & "/SQLSetupPathDescription", "Visible", "True")
-                Wizard.SetNode(doc, Step2 & "/SQLTargetOS", Nothing, "不明")
+                Wizard.SetNode(doc, Wizard.StepNode(2) & "/SQLSetupPathDescription", "Visible", "True")
+                Wizard.SetNode(doc, Wizard.StepNode(2) & "/SQLTargetOS", Nothing, "不明")
             End Sub
         Using w As New Wizard(Setup(items, more:=sql), Function(f, text) If(text.Contains("手動インストール"), DialogResult.No, DialogResult.Yes))
             w.ToStep2()
@@ -233,8 +231,8 @@ Public Class SetupTests
         File.WriteAllText(Path.Combine(Wizard.AppDir, "sql.cmd"), "-c ""exit 0""")
         Dim sql As Action(Of XmlDocument) =
             Sub(doc)
-                Wizard.SetNode(doc, Step2 & "/SQLSetupPathDescription", "Visible", "True")
-                Wizard.SetNode(doc, Step2 & "/SQLTargetOS", Nothing, "不明")
+                Wizard.SetNode(doc, Wizard.StepNode(2) & "/SQLSetupPathDescription", "Visible", "True")
+                Wizard.SetNode(doc, Wizard.StepNode(2) & "/SQLTargetOS", Nothing, "不明")
             End Sub
         For Each c In {New With {.VersionUp = False, .Skip = "False", .Result = "インストール済み"},
                        New With {.VersionUp = True, .Skip = "True", .Result = "インストール済み"},

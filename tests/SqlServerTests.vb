@@ -6,9 +6,6 @@ Imports Set_upTool_4
 Public Class SqlServerTests
     Implements IDisposable
 
-    Private Const Step2 As String = "Root/Interface/StepPanel/Step[@Number='2']"
-    Private Const Step3 As String = "Root/Interface/StepPanel/Step[@Number='3']"
-    Private Const Step5 As String = "Root/Interface/StepPanel/Step[@Number='5']"
     ' clsPs.GetOSVersionName's name for an OS it does not know, which is this machine's under Mono.
     Private Const ThisOs As String = "不明"
 
@@ -26,10 +23,10 @@ Public Class SqlServerTests
                                 Optional ByVal instance As String = "NEWINST",
                                 Optional ByVal more As Action(Of XmlDocument) = Nothing) As Action(Of XmlDocument)
         Return Sub(doc)
-                   Wizard.SetNode(doc, Step2 & "/SQLSetupPathDescription", "Visible", "True")
-                   Wizard.SetNode(doc, Step2 & "/SQLSetupPathDescription", "Category", category)
-                   Wizard.SetNode(doc, Step2 & "/SQLSetupPathDescription", "SelectableInstance", "SQLEXPRESS;SQL2019")
-                   Wizard.SetNode(doc, Step2 & "/SQLTargetOS", Nothing, "Windows10;" & targetOs)
+                   Wizard.SetNode(doc, Wizard.StepNode(2) & "/SQLSetupPathDescription", "Visible", "True")
+                   Wizard.SetNode(doc, Wizard.StepNode(2) & "/SQLSetupPathDescription", "Category", category)
+                   Wizard.SetNode(doc, Wizard.StepNode(2) & "/SQLSetupPathDescription", "SelectableInstance", "SQLEXPRESS;SQL2019")
+                   Wizard.SetNode(doc, Wizard.StepNode(2) & "/SQLTargetOS", Nothing, "Windows10;" & targetOs)
                    Wizard.SetNode(doc, "Root/SQLserver/InstanceName", Nothing, instance)
                    Wizard.SetNode(doc, "Root/SQLserver/ConnectionTimeout", Nothing, "1")
                    If more IsNot Nothing Then more(doc)
@@ -94,7 +91,7 @@ Public Class SqlServerTests
 
     <Fact>
     Public Sub Step2NextRefusesMissingOrWrongSqlSettings()
-        Dim ssi As Action(Of XmlDocument) = Sub(doc) Wizard.SetNode(doc, Step2 & "/SQLFileDescription", "Visible", "True")
+        Dim ssi As Action(Of XmlDocument) = Sub(doc) Wizard.SetNode(doc, Wizard.StepNode(2) & "/SQLFileDescription", "Visible", "True")
         Using w As New Wizard(Sql("Both", more:=ssi))
             Dim frm As frmMain = w.Form
             w.ToStep2()
@@ -128,7 +125,7 @@ Public Class SqlServerTests
     Private Shared Function Step3Rows(ByVal instance As String) As Action(Of XmlDocument)
         Return Sql("Select", instance:=instance, more:=
             Sub(doc)
-                Dim lv As XmlNode = doc.SelectSingleNode(Step3 & "/ListView")
+                Dim lv As XmlNode = doc.SelectSingleNode(Wizard.StepNode(3) & "/ListView")
                 lv.InnerXml = "<Item Type=""SQLServerServiceCheck"" Name=""サービス"" TargetValue="""" Description=""OK"" NGDescription=""NG"" />" &
                               "<Item Type=""SQLServerCheck"" Name=""接続"" TargetValue="""" Description=""OK"" NGDescription=""NG"" />"
             End Sub)
@@ -174,7 +171,7 @@ Public Class SqlServerTests
     Public Sub Step5SqlServerItemIsSkippedForChosenInstance()
         Dim step5Sql As Action(Of XmlDocument) =
             Sub(doc)
-                Dim msi As XmlElement = doc.SelectSingleNode(Step5 & "/ListView/Item")
+                Dim msi As XmlElement = doc.SelectSingleNode(Wizard.StepNode(5) & "/ListView/Item")
                 msi.SetAttribute("Number", "2")
                 Dim sql As XmlDocumentFragment = doc.CreateDocumentFragment()
                 sql.InnerXml = "<Item Number=""1"" Name=""SQL Server"" Type=""SQLServer"" ExcCategory=""App"" Id=""sql.cmd"" File=""setup.exe"" DllName=""SqlDll"" ZipDevelopment=""False"" VersionUpSkip=""False"" />"

@@ -97,6 +97,11 @@ Friend Class Wizard
     Implements IDisposable
 
     Private Shared strShipped As String
+
+    ''' <summary>The XPath of step n's node in Setting.xml.</summary>
+    Public Shared Function StepNode(ByVal n As Integer) As String
+        Return "Root/Interface/StepPanel/Step[@Number='" & n & "']"
+    End Function
     Public ReadOnly Form As frmMain
     Public ReadOnly Dialogs As DialogWatcher
 

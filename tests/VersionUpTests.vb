@@ -6,9 +6,6 @@ Imports Set_upTool_4
 Public Class VersionUpTests
     Implements IDisposable
 
-    Private Const Step2 As String = "Root/Interface/StepPanel/Step[@Number='2']"
-    Private Const Step3 As String = "Root/Interface/StepPanel/Step[@Number='3']"
-    Private Const Step5 As String = "Root/Interface/StepPanel/Step[@Number='5']"
     Private Const Uninstall As String = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\{5A3B2E10-SAMPLE}"
     Private Const Folders As String = "SOFTWARE\Microsoft\Windows\CurrentVersion\Installer\Folders"
     Private ReadOnly strInstalled As String = Path.Combine(Wizard.AppDir, "installed", "SampleProduct")
@@ -42,10 +39,10 @@ Public Class VersionUpTests
             Sub(doc)
                 WithCustomDll(doc)
                 doc.DocumentElement.InnerXml &= "<Shortcut DllName=""Custom"" CreateShortcutMethod=""CreateShortcut"" />"
-                doc.SelectSingleNode(Step3 & "/ListView").InnerXml &=
+                doc.SelectSingleNode(Wizard.StepNode(3) & "/ListView").InnerXml &=
                     "<Item Type=""Memory"" Name=""スキップ"" TargetValue=""1"" Description=""OK"" NGDescription=""NG"" VersionupSkip=""True"" />" &
                     "<Item Type=""SQLServerCheck"" Name=""SQL"" TargetValue="""" Description=""OK"" NGDescription=""NG"" />"
-                Dim msi As XmlElement = doc.SelectSingleNode(Step5 & "/ListView/Item")
+                Dim msi As XmlElement = doc.SelectSingleNode(Wizard.StepNode(5) & "/ListView/Item")
                 msi.SetAttribute("Number", "3")
                 Dim fragment As XmlDocumentFragment = doc.CreateDocumentFragment()
                 fragment.InnerXml = "<Item Number=""1"" Name=""バックアップ"" Type=""FileBackup"" ExcCategory=""Custom"" Id=""FileBackup"" ZipDevelopment=""False"" VersionUpSkip=""False"" />" &
@@ -120,17 +117,17 @@ Public Class VersionUpTests
         Reg.SetKey(Reg.Services & "MSSQL$SQL2019", "DisplayName", "SQL Server (SQL2019)")
         Dim sql As Action(Of XmlDocument) =
             Sub(doc)
-                Wizard.SetNode(doc, Step2 & "/SQLSetupPathDescription", "Visible", "True")
-                Wizard.SetNode(doc, Step2 & "/SQLSetupPathDescription", "Category", "Select")
-                Wizard.SetNode(doc, Step2 & "/SQLSetupPathDescription", "SelectableInstance", "SQLEXPRESS;SQL2019")
-                Wizard.SetNode(doc, Step2 & "/SQLSetupPathDescription", "NewSetupInstance", "SQL2019")
+                Wizard.SetNode(doc, Wizard.StepNode(2) & "/SQLSetupPathDescription", "Visible", "True")
+                Wizard.SetNode(doc, Wizard.StepNode(2) & "/SQLSetupPathDescription", "Category", "Select")
+                Wizard.SetNode(doc, Wizard.StepNode(2) & "/SQLSetupPathDescription", "SelectableInstance", "SQLEXPRESS;SQL2019")
+                Wizard.SetNode(doc, Wizard.StepNode(2) & "/SQLSetupPathDescription", "NewSetupInstance", "SQL2019")
             End Sub
         ' The custom DLL's method names the instance (SQLEXPRESS) from the installed path.
         Using w As New Wizard(Sub(doc)
                                   sql(doc)
                                   WithCustomDll(doc)
-                                  Wizard.SetNode(doc, Step2 & "/SQLSetupPathDescription", "ClassName", "Custom")
-                                  Wizard.SetNode(doc, Step2 & "/SQLSetupPathDescription", "MethodName", "GetInstalledInstance")
+                                  Wizard.SetNode(doc, Wizard.StepNode(2) & "/SQLSetupPathDescription", "ClassName", "Custom")
+                                  Wizard.SetNode(doc, Wizard.StepNode(2) & "/SQLSetupPathDescription", "MethodName", "GetInstalledInstance")
                               End Sub)
             Assert.Equal(2, w.Form.cmbInstance.Items.Count)
             Assert.Equal("MSSQL$SQLEXPRESS", SelectedId(w))
@@ -141,8 +138,8 @@ Public Class VersionUpTests
         ' Without one, the first item that is NewSetupInstance or VersionUpInstance.
         Using w As New Wizard(Sub(doc)
                                   sql(doc)
-                                  Wizard.SetNode(doc, Step2 & "/SQLSetupPathDescription", "NewSetupInstance", "")
-                                  Wizard.SetNode(doc, Step2 & "/SQLSetupPathDescription", "VersionUpInstance", "SQLEXPRESS")
+                                  Wizard.SetNode(doc, Wizard.StepNode(2) & "/SQLSetupPathDescription", "NewSetupInstance", "")
+                                  Wizard.SetNode(doc, Wizard.StepNode(2) & "/SQLSetupPathDescription", "VersionUpInstance", "SQLEXPRESS")
                               End Sub)
             Assert.Equal("MSSQL$SQLEXPRESS", SelectedId(w))
         End Using

@@ -6,9 +6,6 @@ Imports Set_upTool_4
 Public Class WizardStepTests
     Implements IDisposable
 
-    Private Const Step1 As String = "Root/Interface/StepPanel/Step[@Number='1']"
-    Private Const Step2 As String = "Root/Interface/StepPanel/Step[@Number='2']"
-    Private Const Step3 As String = "Root/Interface/StepPanel/Step[@Number='3']"
     Private Const Ndp As String = "SOFTWARE\Microsoft\NET Framework Setup\NDP\"
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -65,7 +62,7 @@ Public Class WizardStepTests
             Assert.True(w.Dialogs.Saw("ライセンスファイルが存在しません。"))
             Assert.Equal(2, w.Field("intSelectStepNumber"))
         End Using
-        Using w As New Wizard(Sub(doc) Wizard.SetNode(doc, Step2 & "/License", "Type", "Code"))
+        Using w As New Wizard(Sub(doc) Wizard.SetNode(doc, Wizard.StepNode(2) & "/License", "Type", "Code"))
             Assert.False(w.Form.cmdSelectLicensePath.Visible)
             w.ToStep2()
             w.Form.txtLicense.Text = ""
@@ -99,7 +96,7 @@ Public Class WizardStepTests
             Row("JPN LanguagePack", ".NET 3.5 日本語", "3.5") &
             Row("WindowsInstaller", "WindowsInstaller", "4.5") &
             Row("Memory", "スキップ", "1", "VersionupSkip=""True""")
-        Using w As New Wizard(Sub(doc) doc.SelectSingleNode(Step3 & "/ListView").InnerXml = rows)
+        Using w As New Wizard(Sub(doc) doc.SelectSingleNode(Wizard.StepNode(3) & "/ListView").InnerXml = rows)
             w.ToStep2()
             w.NextStep()
             Dim items = w.Form.lvwPcComposition.Items
@@ -175,7 +172,7 @@ Public Class WizardStepTests
 
     <Fact>
     Public Sub StartUpAsksForDotNet35OnlyWhenMissing()
-        Dim startUp As Action(Of XmlDocument) = Sub(doc) Wizard.SetNode(doc, Step1 & "/CheckStartUpFramework35", Nothing, "True")
+        Dim startUp As Action(Of XmlDocument) = Sub(doc) Wizard.SetNode(doc, Wizard.StepNode(1) & "/CheckStartUpFramework35", Nothing, "True")
         Dim closeDialog As Func(Of Form, String, DialogResult) = Function(f, text) If(TypeOf f Is frmDriveSelector, DialogResult.Cancel, DialogResult.Yes)
         Using w As New Wizard(startUp, closeDialog)
             Wizard.Pump(500)
