@@ -44,8 +44,8 @@ Public Class ComponentTests
             ToStep4(w)
             Dim items = w.Form.lvwComponent.Items
             Assert.Equal(2, items.Count)
-            Assert.Equal({"設定済", "1", ".Net Framework 3.5", "インストール済み"}, items(0).SubItems.Cast(Of ListViewItem.ListViewSubItem).Take(4).Select(Function(s) s.Text))
-            Assert.Equal({"未設定", "2", ".Net Framework 4.0", "インストールが必要です"}, items(1).SubItems.Cast(Of ListViewItem.ListViewSubItem).Take(4).Select(Function(s) s.Text))
+            Assert.Equal({"設定済", "1", ".Net Framework 3.5", "インストール済み"}, Wizard.Cells(items(0)).Take(4))
+            Assert.Equal({"未設定", "2", ".Net Framework 4.0", "インストールが必要です"}, Wizard.Cells(items(1)).Take(4))
             Assert.Equal("未設定のコンポーネントがあります。", w.Form.lblComponentResult.Text)
             Assert.False(w.Form.cmdNext.Enabled)
             Assert.True(w.Form.cmdStartComponent.Enabled)

@@ -69,7 +69,7 @@ Public Class SetupTests
             w.ToStep5()
             w.RunStep5()
             Dim row As ListViewItem = w.Form.lvwProgress.Items(0)
-            Assert.Equal({"成功", "1", "SampleProduct のインストール", "正常完了"}, row.SubItems.Cast(Of ListViewItem.ListViewSubItem).Take(4).Select(Function(s) s.Text))
+            Assert.Equal({"成功", "1", "SampleProduct のインストール", "正常完了"}, Wizard.Cells(row).Take(4))
             Assert.True(File.Exists(Path.Combine(strInstall, "Program Files", "SampleProduct", "Product.txt")))
             Assert.Equal("new", File.ReadAllText(Path.Combine(strInstall, "master.dat")))
             Assert.False(File.Exists(Path.Combine(strInstall, "master.dat.bak")))

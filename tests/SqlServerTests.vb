@@ -126,13 +126,8 @@ Public Class SqlServerTests
         Return Sql("Select", instance:=instance, more:=
             Sub(doc)
                 Dim lv As XmlNode = doc.SelectSingleNode(Wizard.StepNode(3) & "/ListView")
-                lv.InnerXml = "<Item Type=""SQLServerServiceCheck"" Name=""サービス"" TargetValue="""" Description=""OK"" NGDescription=""NG"" />" &
-                              "<Item Type=""SQLServerCheck"" Name=""接続"" TargetValue="""" Description=""OK"" NGDescription=""NG"" />"
+                lv.InnerXml = Wizard.CheckRow("SQLServerServiceCheck", "サービス", "") & Wizard.CheckRow("SQLServerCheck", "接続", "")
             End Sub)
-    End Function
-
-    Private Shared Function RowTexts(ByVal item As ListViewItem) As String()
-        Return item.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text).ToArray()
     End Function
 
     <Fact>
@@ -142,7 +137,7 @@ Public Class SqlServerTests
             w.ToStep2()
             w.NextStep()
             Dim rows = w.Form.lvwPcComposition.Items
-            Assert.Equal({"サービス", "LocalSystem", "", "OK"}, RowTexts(rows(0)))
+            Assert.Equal({"サービス", "LocalSystem", "", "OK"}, Wizard.Cells(rows(0)))
             Assert.Equal(Color.Blue, rows(0).ForeColor)
             Assert.Equal("接続エラー", rows(1).SubItems(1).Text)
             Assert.Contains(rows(1).SubItems(3).Text, {"SQLServerの対象のインスタンスが存在しません", "SQLServerに接続可能なユーザーではありません", "SQLServerの接続確認に失敗しました"})
@@ -162,7 +157,7 @@ Public Class SqlServerTests
             w.ToStep2()
             w.NextStep()
             Dim rows = w.Form.lvwPcComposition.Items
-            Assert.Equal({"サービス", "対象サービスがありません", "", "NG"}, RowTexts(rows(0)))
+            Assert.Equal({"サービス", "対象サービスがありません", "", "NG"}, Wizard.Cells(rows(0)))
             Assert.Equal("SQLServerのサービスが存在しません", rows(1).SubItems(3).Text)
         End Using
     End Sub

@@ -98,6 +98,16 @@ Friend Class Wizard
 
     Private Shared strShipped As String
 
+    ''' <summary>The texts of a list row: the item's, then its sub-items'.</summary>
+    Public Shared Function Cells(ByVal item As ListViewItem) As String()
+        Return item.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text).ToArray()
+    End Function
+
+    ''' <summary>A step 3 check row for Setting.xml, passing with "OK" and failing with "NG".</summary>
+    Public Shared Function CheckRow(ByVal type As String, ByVal name As String, ByVal target As String, Optional ByVal more As String = "") As String
+        Return String.Format("<Item Type=""{0}"" Name=""{1}"" TargetValue=""{2}"" Description=""OK"" NGDescription=""NG"" {3}/>", type, name, target, more)
+    End Function
+
     ''' <summary>The XPath of step n's node in Setting.xml.</summary>
     Public Shared Function StepNode(ByVal n As Integer) As String
         Return "Root/Interface/StepPanel/Step[@Number='" & n & "']"

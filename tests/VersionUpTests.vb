@@ -40,8 +40,7 @@ Public Class VersionUpTests
                 WithCustomDll(doc)
                 doc.DocumentElement.InnerXml &= "<Shortcut DllName=""Custom"" CreateShortcutMethod=""CreateShortcut"" />"
                 doc.SelectSingleNode(Wizard.StepNode(3) & "/ListView").InnerXml &=
-                    "<Item Type=""Memory"" Name=""スキップ"" TargetValue=""1"" Description=""OK"" NGDescription=""NG"" VersionupSkip=""True"" />" &
-                    "<Item Type=""SQLServerCheck"" Name=""SQL"" TargetValue="""" Description=""OK"" NGDescription=""NG"" />"
+                    Wizard.CheckRow("Memory", "スキップ", "1", "VersionupSkip=""True""") & Wizard.CheckRow("SQLServerCheck", "SQL", "")
                 Dim msi As XmlElement = doc.SelectSingleNode(Wizard.StepNode(5) & "/ListView/Item")
                 msi.SetAttribute("Number", "3")
                 Dim fragment As XmlDocumentFragment = doc.CreateDocumentFragment()

@@ -72,47 +72,39 @@ Public Class WizardStepTests
         End Using
     End Sub
 
-    Private Shared Function Row(ByVal type As String, ByVal name As String, ByVal target As String, Optional ByVal more As String = "") As String
-        Return String.Format("<Item Type=""{0}"" Name=""{1}"" TargetValue=""{2}"" Description=""OK"" NGDescription=""NG"" {3}/>", type, name, target, more)
-    End Function
-
-    Private Shared Function Cells(ByVal item As ListViewItem) As String()
-        Return item.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text).ToArray()
-    End Function
-
     <Fact>
     Public Sub Step3ChecksEveryTypeAgainstThisMachine()
         Reg.SetKey(Ndp & "v3.5", "Install", 1)
         Reg.SetKey(Ndp & "v3.5\1041", "Install", 1)
         Dim rows As String = "<!-- a comment row -->" &
-            Row("Security", "権限", "Administrator") &
-            Row("OS", "OS", "Windows7@SP1;不明", "VisibleFalseOs=""Windows7 SP1""") &
-            Row("Architecture", "アーキテクチャ", "x64;x86") &
-            Row("Memory", "メモリ", "1@0") &
-            Row("SystemDrive", "システム(%SysDr%)", "10240@1") &
-            Row("InstallDrive", "インストール先(%Dr%)", "100") &
-            Row("SQLServerInstallDrive", "SQL(%SqlDr%)", "100@50") &
-            Row(".Net Framework", ".NET 3.5", "3.5") &
-            Row("JPN LanguagePack", ".NET 3.5 日本語", "3.5") &
-            Row("WindowsInstaller", "WindowsInstaller", "4.5") &
-            Row("Memory", "スキップ", "1", "VersionupSkip=""True""")
+            Wizard.CheckRow("Security", "権限", "Administrator") &
+            Wizard.CheckRow("OS", "OS", "Windows7@SP1;不明", "VisibleFalseOs=""Windows7 SP1""") &
+            Wizard.CheckRow("Architecture", "アーキテクチャ", "x64;x86") &
+            Wizard.CheckRow("Memory", "メモリ", "1@0") &
+            Wizard.CheckRow("SystemDrive", "システム(%SysDr%)", "10240@1") &
+            Wizard.CheckRow("InstallDrive", "インストール先(%Dr%)", "100") &
+            Wizard.CheckRow("SQLServerInstallDrive", "SQL(%SqlDr%)", "100@50") &
+            Wizard.CheckRow(".Net Framework", ".NET 3.5", "3.5") &
+            Wizard.CheckRow("JPN LanguagePack", ".NET 3.5 日本語", "3.5") &
+            Wizard.CheckRow("WindowsInstaller", "WindowsInstaller", "4.5") &
+            Wizard.CheckRow("Memory", "スキップ", "1", "VersionupSkip=""True""")
         Using w As New Wizard(Sub(doc) doc.SelectSingleNode(Wizard.StepNode(3) & "/ListView").InnerXml = rows)
             w.ToStep2()
             w.NextStep()
             Dim items = w.Form.lvwPcComposition.Items
             Assert.Equal(11, items.Count)
             Assert.Contains("Administrator", items(0).SubItems(1).Text)
-            Assert.Equal({"OS", "不明 ", "不明", "OK"}, Cells(items(1)))
+            Assert.Equal({"OS", "不明 ", "不明", "OK"}, Wizard.Cells(items(1)))
             Assert.Equal(If(IntPtr.Size = 8, "x64", "x86"), items(2).SubItems(1).Text)
             Dim dblMemory As Double = Math.Ceiling(My.Computer.Info.TotalPhysicalMemory / 1024 / 1024)
-            Assert.Equal({"メモリ", dblMemory & "MB", "2MB", "OK"}, Cells(items(3)))
+            Assert.Equal({"メモリ", dblMemory & "MB", "2MB", "OK"}, Wizard.Cells(items(3)))
             Assert.Equal("システム(/)", items(4).Text)
             Assert.Equal("10GB", items(4).SubItems(2).Text)
             Assert.Equal({"インストール先(/)", "0.1GB"}, {items(5).Text, items(5).SubItems(2).Text})
             Assert.Equal("SQL(/)", items(6).Text)
             Assert.Equal(".Net Framework3.5は、インストール済みです。", items(7).SubItems(1).Text)
             Assert.Equal(".Net Framework3.5日本語 LanguagePackは、インストール済みです。", items(8).SubItems(1).Text)
-            Assert.Equal({"WindowsInstaller", "WindowsInstallerは、インストールされていません", "4.5", "NG"}, Cells(items(9)))
+            Assert.Equal({"WindowsInstaller", "WindowsInstallerは、インストールされていません", "4.5", "NG"}, Wizard.Cells(items(9)))
             Assert.Equal(Color.Red, items(9).ForeColor)
             Assert.Equal(Color.Blue, items(10).ForeColor)
             Assert.Equal("診断の結果、問題がありました。赤字の項目を確認してください。", w.Form.lblPcComResult.Text)
