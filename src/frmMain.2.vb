@@ -728,11 +728,16 @@ Partial Public Class frmMain
             Me.Close()
         Finally
             ' Reached on success and after Catch. The wait form is closed on both paths before the
-            ' main form is shown.
+            ' main form is shown, unless Application.Exit above has already closed it.
             frmWait.Close()
             frmWait.Dispose()
             '処理完了～フォームの表示
-            Me.Show()
+            If Not Me.IsDisposed Then
+                Me.Show()
+            Else
+                ' A closed form left minimized would still be shown once more by Mono after Load.
+                Me.WindowState = FormWindowState.Normal
+            End If
         End Try
 
     End Sub

@@ -672,8 +672,8 @@ Partial Public Class frmMain
         Dim strTargetpath As String = TargetPath
         ' Walks up from the target toward its root and tests the first folder that exists. The
         ' loop runs one more time than there are path segments. For example, "D:\A\B" tries
-        ' D:\A\B, then D:\A, then D:. If no level exists, True is returned without any test.
-        Dim intRoop As Integer = TargetPath.Split("\"c).Length
+        ' D:\A\B, then D:\A, then D:\. If no level exists, True is returned without any test.
+        Dim intRoop As Integer = TargetPath.Split("\"c, "/"c).Length
 
         For index As Int32 = 0 To intRoop
 
@@ -696,8 +696,8 @@ Partial Public Class frmMain
             End If
 
             Dim strChangeOneChild As String = Path.GetFileName(strTargetpath)
-            ' Removes the last segment and its trailing backslash to move to the parent.
-            strTargetpath = strTargetpath.Replace(strChangeOneChild, "").TrimEnd("\")
+            ' Moves to the parent folder.
+            strTargetpath = Path.GetDirectoryName(strTargetpath)
         Next
         Return blnResult
     End Function

@@ -133,8 +133,10 @@ Friend Class Wizard
         Form = New frmMain
         Try
             Form.Show()
-        Catch ex As ObjectDisposedException
-            ' Load ended the program (Application.Exit) before its own Show.
+        Catch
+            ' Load threw: leave no watcher or edited Setting.xml to the next test.
+            Dispose()
+            Throw
         End Try
         Pump()
     End Sub

@@ -78,8 +78,10 @@ Public Class VersionUpTests
         For Each c In {New With {.Installed = "1.0.0", .Message = "既に同一のバージョンは適用済みです。セットアップツールを終了します。"},
                        New With {.Installed = "1.0.10", .Message = "古いバージョンのセットアップEXEは、起動できません。"}}
             Installed(c.Installed)
+            ' Load ends the tool (Application.Exit) without throwing.
             Using w As New Wizard()
                 Assert.True(w.Dialogs.Saw(c.Message))
+                Assert.True(w.Form.IsDisposed)
                 Assert.False(w.Field("blnVersionUp"))
             End Using
         Next

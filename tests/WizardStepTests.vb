@@ -30,7 +30,8 @@ Public Class WizardStepTests
             Assert.True(w.Dialogs.Saw("SampleProductのインストール先にシステムドライブが指定されています。"))
             Assert.Equal(2, w.Field("intSelectStepNumber"))
 
-            frm.txtSetupPath.Text = "/proc/inst"
+            ' Two levels below a folder that does not exist: the write test walks up to /proc.
+            frm.txtSetupPath.Text = "/proc/new/deep/inst"
             blnRefuseSystemDrive = False
             w.NextStep()
             Assert.True(w.Dialogs.Saw("SampleProductのインストール先に設定したフォルダに対して、書き込み権限がありません。"))
