@@ -695,7 +695,6 @@ Partial Public Class frmMain
                 Exit For
             End If
 
-            Dim strChangeOneChild As String = Path.GetFileName(strTargetpath)
             ' Moves to the parent folder.
             strTargetpath = Path.GetDirectoryName(strTargetpath)
         Next
