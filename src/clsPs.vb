@@ -343,59 +343,61 @@ Public Class clsPs
         Pprogressbar.Value = 0
         Pprogressbar.Visible = True
 
-        Dim Sw As New System.IO.StreamWriter(OutputFilePath, False, System.Text.Encoding.GetEncoding("shift_jis"))
-        Dim strData As String = ""
-        Dim intCount As Integer = 0
+        Using Sw As New System.IO.StreamWriter(OutputFilePath, False, System.Text.Encoding.GetEncoding("shift_jis"))
+            Dim strData As String = ""
+            Dim intCount As Integer = 0
 
-        If blnOutputHeader = True Then
+            If blnOutputHeader = True Then
 
-            For Each Column As DataColumn In Dt.Columns
-                Dim ColumnValue As Object = Column.ColumnName
-                If Not strData = "" Then
-                    strData = strData & Separator
-                End If
+                For Each Column As DataColumn In Dt.Columns
+                    Dim ColumnValue As Object = Column.ColumnName
+                    If Not strData = "" Then
+                        strData = strData & Separator
+                    End If
 
-                ' Quoting only wraps each field; quotes or separators inside a value are written
-                ' unchanged.
-                If blnDoubleQuotation = True Then
-                    strData = strData + """" & ColumnValue & """"
-                Else
-                    strData = strData + ColumnValue
+                    ' Quoting only wraps each field; quotes or separators inside a value are written
+                    ' unchanged.
+                    If blnDoubleQuotation = True Then
+                        strData = strData + """" & ColumnValue & """"
+                    Else
+                        strData = strData + ColumnValue
 
-                End If
+                    End If
+                Next
+                ' 書込み
+                Sw.WriteLine(strData)
+            End If
+
+            For Each Row As DataRow In Dt.Rows
+                strData = ""
+                For Each Column As DataColumn In Dt.Columns
+                    Dim ColumnValue As Object = Column.ColumnName
+                    If Not strData = "" Then
+                        strData = strData & Separator
+
+                    End If
+                    If blnDoubleQuotation = True Then
+                        strData = strData + """" & Row.Item(ColumnValue) & """"
+                    Else
+                        strData = strData & Row.Item(ColumnValue)
+
+                    End If
+                Next
+                ' 書込み
+                Sw.WriteLine(strData)
+
+                intCount = intCount + 1
+                lblCount.Text = intCount & " / " & Dt.Rows.Count
+                Pprogressbar.Value = intCount
+                ' DoEvents lets the label and progress bar repaint during a long export. It also lets
+                ' other UI events run before the file is finished.
+                Application.DoEvents()
             Next
-            ' 書込み
-            Sw.WriteLine(strData)
-        End If
 
-        For Each Row As DataRow In Dt.Rows
-            strData = ""
-            For Each Column As DataColumn In Dt.Columns
-                Dim ColumnValue As Object = Column.ColumnName
-                If Not strData = "" Then
-                    strData = strData & Separator
+            Sw.Close()
+            Sw.Dispose()
 
-                End If
-                If blnDoubleQuotation = True Then
-                    strData = strData + """" & Row.Item(ColumnValue) & """"
-                Else
-                    strData = strData + Row.Item(ColumnValue)
-
-                End If
-            Next
-            ' 書込み
-            Sw.WriteLine(strData)
-
-            intCount = intCount + 1
-            lblCount.Text = intCount & " / " & Dt.Rows.Count
-            Pprogressbar.Value = intCount
-            ' DoEvents lets the label and progress bar repaint during a long export. It also lets
-            ' other UI events run before the file is finished.
-            Application.DoEvents()
-        Next
-
-        Sw.Close()
-        Sw.Dispose()
+        End Using
 
     End Sub
 
@@ -450,7 +452,6 @@ Public Class clsPs
                     End If
 
                     If blnDoubleQuotation = True Then
-                        ' Unlike the overload with a progress bar, ToString is used here, so
                         ' DBNull fields are written as empty text.
                         strData = strData & """" & Row.Item(ColumnValue).ToString & """"
                     Else

@@ -164,6 +164,21 @@ Public Class LogAndDialogTests
     End Sub
 
     <Fact>
+    Public Sub ExportWithProgressWritesNumericColumns()
+        Dim strList As String = Path.Combine(strLogDir, "progress.txt")
+        Dim dt As New DataTable
+        dt.Columns.Add("No", GetType(Integer))
+        dt.Columns.Add("FileName")
+        dt.Rows.Add(1, "必要.dat")
+        dt.Rows.Add(2, "other.dll")
+        Using bar As New ProgressBar, lbl As New Label
+            clsPs.DatatableToOutputFile(dt, vbTab, strList, False, True, bar, lbl)
+            Assert.Equal({"No" & vbTab & "FileName", "1" & vbTab & "必要.dat", "2" & vbTab & "other.dll"}, File.ReadAllLines(strList, ShiftJis))
+            Assert.Equal("2 / 2", lbl.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LookComesFromSettingXml()
         Dim strIcon As String = Path.Combine(Wizard.AppDir, "title.png")
         Using bmp As New Bitmap(8, 8)
