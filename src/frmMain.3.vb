@@ -145,10 +145,11 @@ Partial Public Class frmMain
             End If
 
         Catch ex As Exception '予期せぬエラーの場合
+            ' The form is already closing, and e.Cancel is left False, so it closes after the
+            ' message.
             ShowMessageForm("終了処理でエラーが発生しました。", "frmMain_FormClosing", _
                             "Warning", ex)
             blnChanged = False
-            Me.Close()
         End Try
     End Sub
 
@@ -468,7 +469,9 @@ Partial Public Class frmMain
     Private Sub cmsComponentInstall_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cmsComponentInstall.Opening
         Try
             '選択中の行の文字色が青(インストール済)ならメニュー表示を抑止する
-            If Me.lvwComponent.SelectedItems(0).ForeColor = Color.Blue Then
+            ' lvwComponent_SelectedIndexChanged clears every selection, so the clicked row is read
+            ' as the focused one; with no row clicked yet there is nothing to install.
+            If Me.lvwComponent.FocusedItem Is Nothing OrElse Me.lvwComponent.FocusedItem.ForeColor = Color.Blue Then
                 e.Cancel = True
             End If
 
@@ -492,7 +495,8 @@ Partial Public Class frmMain
 
             Me.cmsComponentInstall.Visible = False
 
-            Dim strName As String = Me.lvwComponent.SelectedItems(0).Text
+            ' Column 2 holds the component name.
+            Dim strName As String = Me.lvwComponent.FocusedItem.SubItems(2).Text
 
             If clsFm.MessageShowQuestion(strName & " のインストールを開始します。よろしいですか？", _
                                          "インストール開始") = True Then
@@ -777,10 +781,14 @@ Partial Public Class frmMain
 
 
             ' SetInit sets blnSuccess to True, and only the .NET dialog can turn it False here. In
-            ' that case no component setup starts, and a later close demands a log.
+            ' that case no component setup starts, the buttons disabled above are enabled again,
+            ' and a later close demands a log.
             If blnSuccess = True Then
                 'コンポーネントセットアップ処理開始
                 StartComponentSetup()
+            Else
+                cmdCancel.Enabled = True
+                cmdOutputLog.Enabled = True
             End If
 
 

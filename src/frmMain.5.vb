@@ -100,9 +100,9 @@ Partial Public Class frmMain
                 strOsParameter = node_Condition.Attributes("OS").Value.Split(";")
                 blnCheckOSParameter = CheckAddListViewOsItem(strOsParameter, clsGlobal.MyOsVersionName, clsGlobal.MyServicePackVersion)
 
-                ' Only rows whose OS condition matches are shown, and intNo counts only the shown
-                ' rows.
-                If blnCheckOSParameter Then
+                ' Only rows whose Architecture and OS conditions both match are shown, and intNo
+                ' counts only the shown rows.
+                If blnCheckArchParameter And blnCheckOSParameter Then
                     Dim strTargetVarietyName As String = ""
                     Dim objColor As Color = Color.Red
                     Dim strAdditionalText As String = ""
@@ -624,7 +624,8 @@ Partial Public Class frmMain
                 strStep5_Result = "Error"
             End If
             ' The tick compares this counter with intProcessCount to detect completion, and StepN
-            ' uses it to pick the next XML item.
+            ' uses it to pick the next XML item. The step methods leave blnProcessing set, so the
+            ' tick starts no next step before this count.
             intCurrentProcess = intCurrentProcess + 1
 
             '実行中フラグを落とす
@@ -800,10 +801,6 @@ Partial Public Class frmMain
                 blnRebootStop = True
             End If
         End If
-
-
-        '実行中フラグを落とす
-        blnProcessing = False
 
     End Sub
 

@@ -8,7 +8,7 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' Runs one list row's step and writes its outcome into columns 3 to 6, so the row must already
-    ''' have at least seven subitems. blnProcessing is cleared at the end whichever path is taken.
+    ''' have at least seven subitems. StepProcess clears blnProcessing once it has counted the step.
     ''' </summary>
     Public Sub StepC(ByVal Item As ListViewItem, ByVal ProcessNumber As Integer)
 
@@ -66,7 +66,6 @@ Partial Public Class frmMain
             blnSkip = False
         End If
 
-        blnProcessing = False
     End Sub
 
     ''' <summary>

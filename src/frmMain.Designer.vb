@@ -788,6 +788,7 @@ Partial Class frmMain
         'lvwComponent
         '
         Me.lvwComponent.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.colComponentStatus, Me.colComponentNumber, Me.colComponentName, Me.colComponentResult, Me.colComponentStartTime, Me.colComponentEndTime, Me.colComponentProgTime})
+        Me.lvwComponent.ContextMenuStrip = Me.cmsComponentInstall
         Me.lvwComponent.Font = New System.Drawing.Font("MS UI Gothic", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.lvwComponent.FullRowSelect = True
         Me.lvwComponent.Location = New System.Drawing.Point(18, 125)

@@ -39,6 +39,7 @@ Public Class ComponentTests
         Dim rows As String = Component(".Net Framework 3.5", "3.5", "ANY") &
                              Component("Windows7 だけ", "2.0", "Windows7@SP1") &
                              "<!-- comment -->" &
+                             Component("IA64 だけ", "2.0", "ANY").Replace("Architecture=""ANY""", "Architecture=""IA64""") &
                              Component(".Net Framework 4.0", "4.0", "Windows10;不明")
         Using w As New Wizard(Components(rows))
             ToStep4(w)
@@ -58,6 +59,35 @@ Public Class ComponentTests
             Assert.Equal("未設定", w.Form.lvwComponent.Items(1).Text)
             Assert.True(w.Form.cmdStartComponent.Enabled)
             Assert.True(w.Form.cmdPrevious.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ContextMenuInstallsTheClickedMissingComponent()
+        Dim strScript As String = Path.Combine(Wizard.AppDir, "comp.sh")
+        File.WriteAllText(strScript, "#!/bin/sh" & vbLf & "echo menu > '" & strMarker & "'" & vbLf)
+        Process.Start("chmod", "+x """ & strScript & """").WaitForExit()
+        Dim rows As String = Component(".Net Framework 3.5", "3.5", "ANY") &
+                             Component(".Net Framework 4.0", "4.0", "ANY").Replace("ExcCategory=""App"" Id=""comp.cmd""", "ExcCategory=""Cmd"" Id=""comp.sh""")
+        Using w As New Wizard(Components(rows))
+            ToStep4(w)
+            Dim lvw As ListView = w.Form.lvwComponent
+            For Each i As Integer In {0, 1}
+                ' A click focuses the row, and the list clears its selection at once.
+                lvw.Items(i).Selected = True
+                lvw.FocusedItem = lvw.Items(i)
+                Assert.Empty(lvw.SelectedItems)
+                lvw.ContextMenuStrip.Show(lvw, New Point(30, 25))
+                Wizard.Pump()
+                ' No menu for the installed row.
+                Assert.Equal(i = 1, lvw.ContextMenuStrip.Visible)
+            Next
+            ' What a click on the menu's item raises.
+            GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(lvw.ContextMenuStrip, {New ToolStripItemClickedEventArgs(w.Form.tsmInstallStart)})
+            Wizard.Pump()
+            Assert.True(w.Dialogs.Saw(".Net Framework 4.0 のインストールを開始します。よろしいですか？"))
+            Assert.Equal("menu", File.ReadAllText(strMarker).Trim())
+            Assert.True(w.Dialogs.Saw(".Net Framework 4.0 のインストールが完了しました。"))
         End Using
     End Sub
 

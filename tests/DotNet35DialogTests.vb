@@ -91,6 +91,9 @@ Public Class DotNet35DialogTests
             ToStep4AndInstall(w)
             Assert.True(w.Dialogs.Saw("【エラー番号 255】"))
             Assert.False(w.Field("blnSuccess"))
+            ' Cancel and the log button work again, so the wizard can be closed with a log.
+            Assert.True(w.Form.cmdCancel.Enabled)
+            Assert.True(w.Form.cmdOutputLog.Enabled)
         End Using
     End Sub
 
