@@ -903,25 +903,28 @@ Public Class clsPs
     ''' <param name="DevelopmentFilePath">展開した後のフルパス</param>
     ''' <remarks></remarks>
     Public Shared Sub ZipDevelopment(ByVal ZipFilePath As String, ByVal DevelopmentFilePath As String)
-        Dim outFile As New System.IO.FileStream(ZipFilePath, System.IO.FileMode.Open, IO.FileAccess.Read)
-        Dim zipStream As New System.IO.Compression.GZipStream(outFile, System.IO.Compression.CompressionMode.Decompress)
+        Using outFile As New System.IO.FileStream(ZipFilePath, System.IO.FileMode.Open, IO.FileAccess.Read)
+            Using zipStream As New System.IO.Compression.GZipStream(outFile, System.IO.Compression.CompressionMode.Decompress)
 
-        ' 解凍後のファイル名・パス
-        Dim outFile1 As New System.IO.FileStream(DevelopmentFilePath, System.IO.FileMode.Create, System.IO.FileAccess.Write)
+                ' 解凍後のファイル名・パス
+                Using outFile1 As New System.IO.FileStream(DevelopmentFilePath, System.IO.FileMode.Create, System.IO.FileAccess.Write)
 
-        ' 解凍処理
-        Dim buffer() As Byte = New Byte(1024) {}
-        Do
-            Dim readSize As Integer = zipStream.Read(buffer, 0, buffer.Length)
-            If readSize = 0 Then
-                Exit Do
-            End If
-            outFile1.Write(buffer, 0, readSize)
-        Loop
-        ' The output file is closed before the GZip stream; closing the GZip stream also closes
-        ' the input file.
-        outFile1.Close()
-        zipStream.Close()
+                    ' 解凍処理
+                    Dim buffer() As Byte = New Byte(1024) {}
+                    Do
+                        Dim readSize As Integer = zipStream.Read(buffer, 0, buffer.Length)
+                        If readSize = 0 Then
+                            Exit Do
+                        End If
+                        outFile1.Write(buffer, 0, readSize)
+                    Loop
+                    ' The output file is closed before the GZip stream; closing the GZip stream
+                    ' also closes the input file. On a failure the Using blocks close all three.
+                    outFile1.Close()
+                    zipStream.Close()
+                End Using
+            End Using
+        End Using
     End Sub
 
     ''' <summary>
@@ -1027,7 +1030,9 @@ Public Class clsPs
                             End If
                         End If
                     End If
+                    regkey1.Close()
                 Next
+                regkey.Close()
             End If
         Next
 
@@ -1536,7 +1541,7 @@ Public Class clsPs
                     ElseIf (osv.wSuiteMask And VER_SUITE_WH_SERVER) > 0 Then
                         strResult = "WindowsHomeServer"
                     ElseIf osv.wProductType = VER_NT_WORKSTATION And
-                            IntPtr.Size = 8 Then
+                            Environment.Is64BitOperatingSystem Then
                         strResult = "WindowsXP"
                     Else
                         strResult = "WindowsServer2003"

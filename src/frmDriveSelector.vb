@@ -245,6 +245,8 @@ Public Class frmDriveSelector
         Catch ex As Exception
             Call clsFm.MessageShowWarning("コンボボックスの選択変更処理でエラーが発生しました。", "警告")
             Me.Close()
+        Finally
+            If objFolderBrowserDialog IsNot Nothing Then objFolderBrowserDialog.Dispose()
         End Try
     End Sub
 

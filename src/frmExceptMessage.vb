@@ -136,9 +136,7 @@ Public Class frmExceptMessage
 
         Try
             Dim sdfSave As New SaveFileDialog()
-            ' "hh" is the 12-hour clock with no AM/PM marker, so 13:05:09 and 01:05:09 on the same
-            ' day both give "_010509".
-            Dim sdfDateTime As String = DateTime.Now.ToString("yyyyMMdd_hhmmss")
+            Dim sdfDateTime As String = DateTime.Now.ToString("yyyyMMdd_HHmmss")
             sdfSave.FileName = sdfDateTime & "_技術情報.log"
             sdfSave.Title = "出力先を選択してください"
             sdfSave.RestoreDirectory = True
@@ -151,14 +149,15 @@ Public Class frmExceptMessage
 
                 ' False overwrites an existing file instead of appending; the text is written as
                 ' Shift_JIS.
-                Dim OutWriter As New IO.StreamWriter(strSavePath, False, _
+                Using OutWriter As New IO.StreamWriter(strSavePath, False, _
                                                          System.Text.Encoding.GetEncoding("shift_jis"))
-                OutWriter.Write(txtMessage.Text)
+                    OutWriter.Write(txtMessage.Text)
 
-                ' The file is closed before the completion message, so it is already released when
-                ' the user sees it.
-                OutWriter.Close()
-                OutWriter.Dispose()
+                    ' The file is closed before the completion message, so it is already released
+                    ' when the user sees it; on a write failure Using closes it.
+                    OutWriter.Close()
+                    OutWriter.Dispose()
+                End Using
 
                 System.Windows.Forms.MessageBox.Show("ログファイルの出力が完了しました。", _
                     "完了", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)

@@ -170,10 +170,12 @@ Public Class frmFileCheck
             End If
 
             ' TopMost is True only while loading, which brings the dialog to the front. It is
-            ' cleared here so the dialog does not stay above other windows afterwards.
+            ' cleared here, and in the Catch, so the dialog does not stay above other windows
+            ' afterwards.
             Me.TopMost = False
 
         Catch ex As Exception
+            Me.TopMost = False
             Me.ShowMessageForm("一時フォルダへの展開後のファイル存在確認画面のロードイベントでエラーが発生しました。", "frmFileCheck_Load", "Warning", ex)
         End Try
     End Sub

@@ -135,6 +135,8 @@ Partial Public Class frmMain
             Dim AryList As System.Collections.ArrayList = clsPs.GetSecurityGroup()
 
             For Each TmpTargetValue2 In TmpTargetValue
+                ' Each pass lists the PC's groups again, so only the last pass's list is kept.
+                RefValue = ""
                 For Each Entry In AryList
                     ' Any one target group present on the PC passes the check. RefValue collects
                     ' the group names for display.

@@ -792,8 +792,8 @@ Partial Public Class frmMain
             Dim dateEndtTime As Date = Date.Now
             Dim tsWorkingTime As TimeSpan = dateEndtTime - dateStartTime
             ' Start, end and duration are written only for steps that ran; skipped rows keep "-".
-            Item.SubItems(4).Text = dateStartTime.ToString("yyyy/MM/dd hh:mm:ss")
-            Item.SubItems(5).Text = dateEndtTime.ToString("yyyy/MM/dd hh:mm:ss")
+            Item.SubItems(4).Text = dateStartTime.ToString("yyyy/MM/dd HH:mm:ss")
+            Item.SubItems(5).Text = dateEndtTime.ToString("yyyy/MM/dd HH:mm:ss")
             Item.SubItems(6).Text = tsWorkingTime.TotalSeconds.ToString("######") & "秒"
 
             '再起動の必要がある場合はフラグ設定

@@ -51,8 +51,8 @@ Partial Public Class frmMain
             Dim endTime As DateTime = DateTime.Now
             Dim sEndsTime As TimeSpan = endTime - startTime
 
-            Item.SubItems.Item(4).Text = startTime.ToString("yyyy/MM/dd hh:mm:ss")
-            Item.SubItems.Item(5).Text = endTime.ToString("yyyy/MM/dd hh:mm:ss")
+            Item.SubItems.Item(4).Text = startTime.ToString("yyyy/MM/dd HH:mm:ss")
+            Item.SubItems.Item(5).Text = endTime.ToString("yyyy/MM/dd HH:mm:ss")
             ' The "#" placeholders print no digit for zero, so a step under half a second shows
             ' only "秒".
             Item.SubItems.Item(6).Text = sEndsTime.TotalSeconds.ToString("######") + "秒"
@@ -232,6 +232,7 @@ Partial Public Class frmMain
                                 blnSuccess = True
                             End If
                         End If
+                        clsPs.ConnectionClose(connServer)
 
                     End If
                 ElseIf strId = "SQLServerServiceCheck" Then
@@ -437,8 +438,8 @@ Partial Public Class frmMain
                     If Not (ProcessNd.Attributes("SQLServerSeparate") Is Nothing) Then
                         If ProcessNd.Attributes("SQLServerSeparate").Value = "True" Then
                             strFilepath = clsDirectory.Temp_Directory + "\" + ProcessNd.Attributes("File").Value
-                            If File.Exists(strFile) Then
-                                File.Delete(strFile)
+                            If File.Exists(strFilepath) Then
+                                File.Delete(strFilepath)
                             End If
                             clsPs.SharpZipDevelopment(txtSQLSetupFilePath.Text, clsDirectory.Temp_Directory, "ZIP_PASSWORD_PLACEHOLDER", "")
 
