@@ -592,6 +592,7 @@ Partial Public Class frmMain
             If FbdSetupPath.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                 txtSetupPath.Text = FbdSetupPath.SelectedPath
             End If
+            FbdSetupPath.Dispose()
 
         Catch ex As Exception '予期せぬエラーの場合
             ShowMessageForm("[フォルダ選択]ボタンの処理でエラーが発生しました。", "cmdSelectSetupPath_Click", _
@@ -624,6 +625,7 @@ Partial Public Class frmMain
             If FbdSetupPath.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                 txtSQLSetupPath.Text = FbdSetupPath.SelectedPath
             End If
+            FbdSetupPath.Dispose()
 
         Catch ex As Exception '予期せぬエラーの場合
             ShowMessageForm("[フォルダ選択]ボタンの処理でエラーが発生しました。", "cmdSelectSQLSetupPath_Click", _
