@@ -903,27 +903,24 @@ Public Class clsPs
     ''' <param name="DevelopmentFilePath">展開した後のフルパス</param>
     ''' <remarks></remarks>
     Public Shared Sub ZipDevelopment(ByVal ZipFilePath As String, ByVal DevelopmentFilePath As String)
-        Using outFile As New System.IO.FileStream(ZipFilePath, System.IO.FileMode.Open, IO.FileAccess.Read)
-            Using zipStream As New System.IO.Compression.GZipStream(outFile, System.IO.Compression.CompressionMode.Decompress)
+        ' 解凍後のファイル名・パス
+        Using outFile As New System.IO.FileStream(ZipFilePath, System.IO.FileMode.Open, IO.FileAccess.Read),
+              zipStream As New System.IO.Compression.GZipStream(outFile, System.IO.Compression.CompressionMode.Decompress),
+              outFile1 As New System.IO.FileStream(DevelopmentFilePath, System.IO.FileMode.Create, System.IO.FileAccess.Write)
 
-                ' 解凍後のファイル名・パス
-                Using outFile1 As New System.IO.FileStream(DevelopmentFilePath, System.IO.FileMode.Create, System.IO.FileAccess.Write)
-
-                    ' 解凍処理
-                    Dim buffer() As Byte = New Byte(1024) {}
-                    Do
-                        Dim readSize As Integer = zipStream.Read(buffer, 0, buffer.Length)
-                        If readSize = 0 Then
-                            Exit Do
-                        End If
-                        outFile1.Write(buffer, 0, readSize)
-                    Loop
-                    ' The output file is closed before the GZip stream; closing the GZip stream
-                    ' also closes the input file. On a failure the Using blocks close all three.
-                    outFile1.Close()
-                    zipStream.Close()
-                End Using
-            End Using
+            ' 解凍処理
+            Dim buffer() As Byte = New Byte(1024) {}
+            Do
+                Dim readSize As Integer = zipStream.Read(buffer, 0, buffer.Length)
+                If readSize = 0 Then
+                    Exit Do
+                End If
+                outFile1.Write(buffer, 0, readSize)
+            Loop
+            ' The output file is closed before the GZip stream; closing the GZip stream also
+            ' closes the input file. On a failure the Using block closes all three.
+            outFile1.Close()
+            zipStream.Close()
         End Using
     End Sub
 
