@@ -14,7 +14,7 @@ Partial Public Class frmMain
 
         Try
             'CommandDisplayTrueファイルが存在しない場合、コマンド画面を非表示にする
-            If Not File.Exists(Application.StartupPath & "\" & "CommandDisplayTrue") Then clsPS.CommandDisplayHide()
+            If Not File.Exists(Application.StartupPath & "\" & "CommandDisplayTrue") Then clsPs.CommandDisplayHide()
 
             'ディレクトリとファイルの設定をセット
             clsPath.SetDirectory(Application.StartupPath)
@@ -22,7 +22,7 @@ Partial Public Class frmMain
 
             'Setting.xmlファイルの存在チェック
             If Not File.Exists(clsFile.Setting_Xml) Then
-                clsFM.MessageShowWarning("Setting.Xmlファイルが展開先一時フォルダに存在しません。", "警告")
+                clsFm.MessageShowWarning("Setting.Xmlファイルが展開先一時フォルダに存在しません。", "警告")
                 ' Environment.Exit ends the process at once, so the Finally below does not run on
                 ' this path.
                 Environment.Exit(0)
@@ -289,7 +289,7 @@ Partial Public Class frmMain
 #Region " タイトルの表示を設定する "
 
             'ウィンドウのタイトルバーを設定する
-            Me.Text = clsPS.ReplaceVariable(docSettingXml.SelectSingleNode("Root/Interface/TitleBar").InnerText, dictVariableList) & " [" & Path.GetFileNameWithoutExtension(Application.ExecutablePath).Replace("_", "") & "]"
+            Me.Text = clsPs.ReplaceVariable(docSettingXml.SelectSingleNode("Root/Interface/TitleBar").InnerText, dictVariableList) & " [" & Path.GetFileNameWithoutExtension(Application.ExecutablePath).Replace("_", "") & "]"
 
             'TopTitleに値をセットする
             lblTopTitle.Text = clsPs.ReplaceVariable(docSettingXml.SelectSingleNode("Root/Interface/TopTitle").InnerText, dictVariableList)
@@ -366,17 +366,17 @@ Partial Public Class frmMain
                 If objChildXmlNode.LocalName = "DefaultSetupPath" Then
                     ' The x64 attribute is always read. The x86 attribute replaces it only when
                     ' GetArchitecture returns "x86", and it must exist in that case.
-                    Dim strAutoSetupPath As String = clsPS.ReplaceVariable(objChildXmlNode.Attributes("x64").Value, dictVariableList)
+                    Dim strAutoSetupPath As String = clsPs.ReplaceVariable(objChildXmlNode.Attributes("x64").Value, dictVariableList)
                     If clsPs.GetArchitecture = "x86" Then
-                        strAutoSetupPath = clsPS.ReplaceVariable(objChildXmlNode.Attributes("x86").Value, dictVariableList)
+                        strAutoSetupPath = clsPs.ReplaceVariable(objChildXmlNode.Attributes("x86").Value, dictVariableList)
                     End If
                     txtSetupPath.Text = strAutoSetupPath
                 End If
                 '初期表示の既存SQLインストール先を設定する
                 If objChildXmlNode.LocalName = "DefaultSQLSetupPath" Then
-                    Dim strAutoSetupPath As String = clsPS.ReplaceVariable(objChildXmlNode.Attributes("x64").Value, dictVariableList)
+                    Dim strAutoSetupPath As String = clsPs.ReplaceVariable(objChildXmlNode.Attributes("x64").Value, dictVariableList)
                     If clsPs.GetArchitecture = "x86" Then
-                        strAutoSetupPath = clsPS.ReplaceVariable(objChildXmlNode.Attributes("x86").Value, dictVariableList)
+                        strAutoSetupPath = clsPs.ReplaceVariable(objChildXmlNode.Attributes("x86").Value, dictVariableList)
                     End If
                     txtSQLSetupPath.Text = strAutoSetupPath
                 End If
@@ -526,23 +526,23 @@ Partial Public Class frmMain
                 End If
 
                 If strAsmVersion = "" And strProductComments = "" Then
-                    clsFM.MessageShowWarning("インストール環境、MSIのバージョンがともに特定できないため起動できません。", "警告")
+                    clsFm.MessageShowWarning("インストール環境、MSIのバージョンがともに特定できないため起動できません。", "警告")
                     ' Unlike Environment.Exit above, Application.Exit returns, so the rest of this
                     ' handler still runs before the application closes.
                     Application.Exit()
                 ElseIf strAsmVersion = "" And Not strProductComments = "" Then
-                    clsFM.MessageShowWarning("MSIのバージョンが特定できないため起動できません。", "警告")
+                    clsFm.MessageShowWarning("MSIのバージョンが特定できないため起動できません。", "警告")
                     Application.Exit()
                 ElseIf Not strAsmVersion = "" And strProductComments = "" Then
-                    clsFM.MessageShowWarning("インストール環境のバージョンが特定できないため起動できません。", "警告")
+                    clsFm.MessageShowWarning("インストール環境のバージョンが特定できないため起動できません。", "警告")
                     Application.Exit()
                 ElseIf strDisplayVersionState = "Equal" Then
                     ' The window is minimized before the message, so only the message is visible.
                     Me.WindowState = FormWindowState.Minimized
-                    clsFM.MessageShowInfo("既に同一のバージョンは適用済みです。セットアップツールを終了します。", "適用済")
+                    clsFm.MessageShowInfo("既に同一のバージョンは適用済みです。セットアップツールを終了します。", "適用済")
                     Application.Exit()
                 ElseIf strDisplayVersionState = "Old" Then
-                    clsFM.MessageShowWarning("古いバージョンのセットアップEXEは、起動できません。", "警告")
+                    clsFm.MessageShowWarning("古いバージョンのセットアップEXEは、起動できません。", "警告")
                     Application.Exit()
                 ElseIf strDisplayVersionState = "New" Then
                     'バージョンUPセットアップであることの設定
@@ -689,7 +689,7 @@ Partial Public Class frmMain
                 End If
 
                 'サービスが既に存在する場合はSQLセットアップパス指定欄を使用不能にする
-                Dim strServiceName As String = clsPS.ReplaceVariable(docSettingXml.SelectSingleNode("Root/Service/ServiceName").InnerText, dictVariableList)
+                Dim strServiceName As String = clsPs.ReplaceVariable(docSettingXml.SelectSingleNode("Root/Service/ServiceName").InnerText, dictVariableList)
                 ' An existing service disables the whole SQL path group, including on a new
                 ' install.
                 If clsPs.CheckService(strServiceName) Then
