@@ -1,7 +1,7 @@
 Public Class clsFm
 
     ''' <summary>
-    ''' 顯示-इन्फोर्मेशन
+    ''' メッセージ表示（情報）
     ''' </summary>
     Public Shared Sub MessageShowInfo(MessageText As String, MessageTitle As String)
 
@@ -11,7 +11,7 @@ Public Class clsFm
     End Sub
 
     ''' <summary>
-    ''' 顯示-警告
+    ''' メッセージ表示（警告）
     ''' </summary>
     Public Shared Sub MessageShowWarning(MessageText As String, MessageTitle As String)
 
@@ -20,7 +20,7 @@ Public Class clsFm
     End Sub
 
     ''' <summary>
-    ''' 顯示-विफलता
+    ''' メッセージ表示（エラー）
     ''' </summary>
     Public Shared Sub MessageShowError(MessageText As String, MessageTitle As String)
 
@@ -29,23 +29,23 @@ Public Class clsFm
     End Sub
 
     ''' <summary>
-    ''' 顯示-प्रश्न
+    ''' メッセージ表示（確認）
     ''' </summary>
     Public Shared Function MessageShowQuestion(MessageText As String, MessageTitle As String) As Boolean
 
-        Dim Return_Value As Object = False
+        Dim Return_Value As Boolean = False
         ' Only Yes yields True; No gives False.
         If MessageBox.Show(MessageText, MessageTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
 
             Return_Value = True
 
         End If
-        Return CBool(Return_Value)
+        Return Return_Value
 
     End Function
 
     ''' <summary>
-    ''' 修飾ComboBox外觀
+    ''' ComboBoxの外観を変更
     ''' </summary>
     Public Shared Function ChangeComboboxFlatStyle(MajorNumber As Integer, MinorNumber As Integer) As FlatStyle
         Dim Return_Value As FlatStyle = FlatStyle.Standard
@@ -60,11 +60,11 @@ Public Class clsFm
     End Function
 
     ''' <summary>
-    ''' 檢查-TextBox控制條件
+    ''' TextBoxの入力チェック
     ''' </summary>
     Public Shared Function CheckEditTextBox(MyTextBox As TextBox) As Boolean
 
-        Dim Return_Value As Object = True
+        Dim Return_Value As Boolean = True
         ' VB string comparison treats Nothing the same as an empty string, so a Nothing Text also
         ' returns False. Text made only of spaces counts as filled in. Passing Nothing as the text
         ' box throws.
@@ -73,7 +73,7 @@ Public Class clsFm
             Return_Value = False
 
         End If
-        Return CBool(Return_Value)
+        Return Return_Value
 
     End Function
 
