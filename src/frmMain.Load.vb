@@ -113,17 +113,17 @@ Partial Public Class frmMain
 
             '追加用DLLの一覧内容から辞書にDLLの定義を登録
             Dim objListCustomDll As XmlNodeList = docSettingXml.SelectNodes("Root/CustomDll/Item")
-            For Each objNodeSqlServerItem As XmlNode In objListCustomDll
+            For Each objNodeCustomDllItem As XmlNode In objListCustomDll
                 ' Name is given without ".dll": ".dll" is appended for the existence check.
                 ' Assembly.Load resolves by assembly name through normal probing, not from
                 ' strDllPath, so the file check only decides whether loading is attempted.
-                Dim strDllName As String = objNodeSqlServerItem.Attributes("Name").Value
+                Dim strDllName As String = objNodeCustomDllItem.Attributes("Name").Value
                 Dim strDllPath As String = clsDirectory.App_Directory & "\" & strDllName & ".dll"
                 If File.Exists(strDllPath) Then
                     '実行時にフォルダ直下のdllファイルをロードする
                     'MakeSFXをする際、ビルド後のイベントに設定を追加 COPY /Y "$(TargetPath)" "$(ProjectDir)" 
                     Dim objDllAsm As Assembly = Assembly.Load(strDllName.Replace(".dll", ""))
-                    Dim strClassName As String = objNodeSqlServerItem.Attributes("ClassName").Value
+                    Dim strClassName As String = objNodeCustomDllItem.Attributes("ClassName").Value
                     Dim objCustomDllInfo As CustomDllInfo
                     objCustomDllInfo.Name = strDllName
                     objCustomDllInfo.ClassName = strClassName
@@ -165,18 +165,18 @@ Partial Public Class frmMain
                 Dim strImageFilePath As String = Path.Combine(clsDirectory.App_Directory, docSettingXml.SelectSingleNode("Root/Interface/pcbIconFile").InnerText)
                 pcbIcon.Image = Image.FromFile(strImageFilePath)
                 Dim strArrayPcbIconSize() As String = docSettingXml.SelectSingleNode("Root/Interface/pcbIconSize").InnerText.Split(",")
-                Dim intPcbIconSizeHeight As Integer = Integer.Parse(strArrayPcbIconSize(0).Trim)
-                Dim intPcbIconSizeWidth As Integer = Integer.Parse(strArrayPcbIconSize(1).Trim)
+                Dim intPcbIconSizeWidth As Integer = Integer.Parse(strArrayPcbIconSize(0).Trim)
+                Dim intPcbIconSizeHeight As Integer = Integer.Parse(strArrayPcbIconSize(1).Trim)
                 ' The first number becomes the width and the second the height, so "48, 32" gives
                 ' a 48-wide, 32-tall picture. pcbIconSize and pcbIconLocation must both exist
                 ' whenever pcbIconFile does.
-                pcbIcon.Size = New Size(intPcbIconSizeHeight, intPcbIconSizeWidth)
+                pcbIcon.Size = New Size(intPcbIconSizeWidth, intPcbIconSizeHeight)
                 Dim strArrayPcbIconLocation() As String = docSettingXml.SelectSingleNode("Root/Interface/pcbIconLocation").InnerText.Split(",")
-                Dim intPcbIconLocationTop As Integer = Integer.Parse(strArrayPcbIconLocation(0).Trim)
-                Dim intPcbIconLocationLeft As Integer = Integer.Parse(strArrayPcbIconLocation(1).Trim)
+                Dim intPcbIconLocationLeft As Integer = Integer.Parse(strArrayPcbIconLocation(0).Trim)
+                Dim intPcbIconLocationTop As Integer = Integer.Parse(strArrayPcbIconLocation(1).Trim)
                 ' The first number is X and the second is Y, so "10, 20" places the icon 10 across
                 ' and 20 down.
-                pcbIcon.Location = New Point(intPcbIconLocationTop, intPcbIconLocationLeft)
+                pcbIcon.Location = New Point(intPcbIconLocationLeft, intPcbIconLocationTop)
                 pcbIcon.SizeMode = PictureBoxSizeMode.StretchImage
                 'タイトルロゴラベルを非表示
                 lblTopTitle.Visible = False
@@ -313,9 +313,7 @@ Partial Public Class frmMain
 
             'ステップ１のパネル色を設定
             Dim objStep1BackColor As Color = Color.FromName(XmlNode_Step1.Attributes("BackColor").Value)
-            ' The string converts to DockStyle 5, which is DockStyle.Fill.
-            Dim placement1 As DockStyle = "5"
-            Call clsPs.PanelControlDock(Me.pnlStep1, placement1, objStep1BackColor)
+            Call clsPs.PanelControlDock(Me.pnlStep1, DockStyle.Fill, objStep1BackColor)
             'ステップメニューの選択色を設定する
             clsPs.SelectLabel(lblStep1Menu, 11)
             lblStep1Title.Text = XmlNode_Step1.Attributes("Name").Value
@@ -476,64 +474,64 @@ Partial Public Class frmMain
 #Region "特別処理　タイトル・バージョンチェック・バージョンアップ扱いのチェック"
 
             'バージョン情報の読み込み
-            Dim strProductName202 As String = docSettingXml.SelectSingleNode("Root/Registry/DisplayName").InnerText
-            Dim strProductVersion202 As String = ""
-            Dim strProductComments As String = ""
+            Dim strProductDisplayName As String = docSettingXml.SelectSingleNode("Root/Registry/DisplayName").InnerText
+            Dim strUninstallString As String = ""
+            Dim strProductDisplayVersion As String = ""
             Dim strAsmVersion As String
             Dim strDisplayVersionState As String
             ' And evaluates every operand, left to right, so InstallFileCheck runs even when the
-            ' product is not found. The empty-version test reads strProductVersion202 only after
+            ' product is not found. The empty test reads strUninstallString only after
             ' CheckProductInstalled has returned. The upgrade branch is taken only when all three
             ' are true; otherwise this is treated as a new install.
-            If clsPs.CheckProductInstalled(strProductName202, strProductVersion202, strProductComments) And Not strProductVersion202 = "" And InstallFileCheck(strProductName202) Then
+            If clsPs.CheckProductInstalled(strProductDisplayName, strUninstallString, strProductDisplayVersion) And Not strUninstallString = "" And InstallFileCheck(strProductDisplayName) Then
                 Dim strSetupProductName As String
                 '#2018_01_25・製品コード・バージョンの読み先を修正--------
-                Dim strProductVersionFilePathName As XmlNode = docSettingXml.SelectSingleNode("Root/Interface/StepPanel/Step[@Number='5']/ListView/Item[@Type='ProductMsi']")
-                strSetupProductName = strProductVersionFilePathName.Attributes("File").Value
+                Dim objProductMsiNode As XmlNode = docSettingXml.SelectSingleNode("Root/Interface/StepPanel/Step[@Number='5']/ListView/Item[@Type='ProductMsi']")
+                strSetupProductName = objProductMsiNode.Attributes("File").Value
                 Dim strSetupProductPath As String = clsDirectory.App_Directory & "\" & strSetupProductName
                 strAsmVersion = clsPs.GetMSIVersion(strSetupProductPath)
-                ' The installed side comes from strProductComments, not strProductVersion202. The
-                ' label reads, for example, "Version ： 1.2.3 ⇒ 1.3.0".
-                lblVersionNumber.Text = "Version ： " & strProductComments & " ⇒ " & strAsmVersion
+                ' The installed side is the registry's DisplayVersion. The label reads, for example,
+                ' "Version ： 1.2.3 ⇒ 1.3.0".
+                lblVersionNumber.Text = "Version ： " & strProductDisplayVersion & " ⇒ " & strAsmVersion
                 lblVersionNumber.Visible = True
-                strDisplayVersion = strProductComments
+                strDisplayVersion = strProductDisplayVersion
 
                 'バージョンUP時にも対応させる処理
                 Dim arrMsiFileVersion() As String = strAsmVersion.Split(".")
-                Dim arrMsiFileVersion_Major As Integer = Integer.Parse(arrMsiFileVersion(0).ToString)
-                Dim arrMsiFileVersion_Minor As Integer = Integer.Parse(arrMsiFileVersion(1).ToString)
-                Dim arrMsiFileVersion_Build As Integer = Integer.Parse(arrMsiFileVersion(2).ToString)
-                Dim arrDisplayVersion() As String = strProductComments.Split(".")
-                Dim arrDisplayVersion_Major As Integer = Integer.Parse(arrDisplayVersion(0).ToString)
-                Dim arrDisplayVersion_Minor As Integer = Integer.Parse(arrDisplayVersion(1).ToString)
-                Dim arrDisplayVersion_Build As Integer = Integer.Parse(arrDisplayVersion(2).ToString)
+                Dim intMsiFileVersion_Major As Integer = Integer.Parse(arrMsiFileVersion(0))
+                Dim intMsiFileVersion_Minor As Integer = Integer.Parse(arrMsiFileVersion(1))
+                Dim intMsiFileVersion_Build As Integer = Integer.Parse(arrMsiFileVersion(2))
+                Dim arrDisplayVersion() As String = strProductDisplayVersion.Split(".")
+                Dim intDisplayVersion_Major As Integer = Integer.Parse(arrDisplayVersion(0))
+                Dim intDisplayVersion_Minor As Integer = Integer.Parse(arrDisplayVersion(1))
+                Dim intDisplayVersion_Build As Integer = Integer.Parse(arrDisplayVersion(2))
                 ' Major, then minor, then build decide the result. Bundled 2.1.0 against installed
                 ' 2.0.9 gives New. Bundled 2.0.9 against installed 2.1.0 gives Old. Only New
                 ' continues as an upgrade.
                 strDisplayVersionState = "Equal"
-                If arrMsiFileVersion_Major < arrDisplayVersion_Major Then
+                If intMsiFileVersion_Major < intDisplayVersion_Major Then
                     strDisplayVersionState = "Old"
-                ElseIf arrMsiFileVersion_Major > arrDisplayVersion_Major Then
+                ElseIf intMsiFileVersion_Major > intDisplayVersion_Major Then
                     strDisplayVersionState = "New"
-                ElseIf arrMsiFileVersion_Minor < arrDisplayVersion_Minor Then
+                ElseIf intMsiFileVersion_Minor < intDisplayVersion_Minor Then
                     strDisplayVersionState = "Old"
-                ElseIf arrMsiFileVersion_Minor > arrDisplayVersion_Minor Then
+                ElseIf intMsiFileVersion_Minor > intDisplayVersion_Minor Then
                     strDisplayVersionState = "New"
-                ElseIf arrMsiFileVersion_Build < arrDisplayVersion_Build Then
+                ElseIf intMsiFileVersion_Build < intDisplayVersion_Build Then
                     strDisplayVersionState = "Old"
-                ElseIf arrMsiFileVersion_Build > arrDisplayVersion_Build Then
+                ElseIf intMsiFileVersion_Build > intDisplayVersion_Build Then
                     strDisplayVersionState = "New"
                 End If
 
-                If strAsmVersion = "" And strProductComments = "" Then
+                If strAsmVersion = "" And strProductDisplayVersion = "" Then
                     clsFm.MessageShowWarning("インストール環境、MSIのバージョンがともに特定できないため起動できません。", "警告")
                     ' Unlike Environment.Exit above, Application.Exit returns, so the rest of this
                     ' handler still runs before the application closes.
                     Application.Exit()
-                ElseIf strAsmVersion = "" And Not strProductComments = "" Then
+                ElseIf strAsmVersion = "" And Not strProductDisplayVersion = "" Then
                     clsFm.MessageShowWarning("MSIのバージョンが特定できないため起動できません。", "警告")
                     Application.Exit()
-                ElseIf Not strAsmVersion = "" And strProductComments = "" Then
+                ElseIf Not strAsmVersion = "" And strProductDisplayVersion = "" Then
                     clsFm.MessageShowWarning("インストール環境のバージョンが特定できないため起動できません。", "警告")
                     Application.Exit()
                 ElseIf strDisplayVersionState = "Equal" Then
@@ -551,10 +549,10 @@ Partial Public Class frmMain
                 End If
             Else
                 'バージョンは、MSIファイルから取得する方法に訂正（201号対応）　→Setup＿41では既存のコードだったため他に移動
-                Dim strProductVersionFilePathName As XmlNode = docSettingXml.SelectSingleNode("Root/Interface/StepPanel/Step[@Number='5']/ListView/Item[@Type='ProductMsi']")
+                Dim objProductMsiNode As XmlNode = docSettingXml.SelectSingleNode("Root/Interface/StepPanel/Step[@Number='5']/ListView/Item[@Type='ProductMsi']")
                 ' Not installed, or no usable installed version: only the bundled MSI version is
                 ' shown.
-                Dim strFilename As String = strProductVersionFilePathName.Attributes("File").Value
+                Dim strFilename As String = objProductMsiNode.Attributes("File").Value
                 Dim strFilePath As String = clsDirectory.App_Directory & "\" & strFilename
                 Dim strMSIVersion As String = clsPs.GetMSIVersion(strFilePath)
 
@@ -646,8 +644,7 @@ Partial Public Class frmMain
                         ' its single argument and its result is read as a string.
                         Dim AsmClass As Assembly = dictCustomDllList(strAutoClass).Asm
                         Dim namespaceName As String = dictCustomDllList(strAutoClass).Name.Replace(".dll", "")
-                        Dim obj As Object = New Object
-                        obj = AsmClass.CreateInstance(namespaceName & "." & strAutoClass)
+                        Dim obj As Object = AsmClass.CreateInstance(namespaceName & "." & strAutoClass)
                         Dim CallFunc As Reflection.MethodInfo = obj.GetType.GetMethod(strAutoMethod)
                         strAutoInstalledInstance = CStr(CallFunc.Invoke(obj, New Object() {strAutoInstalledPath}))
                     End If
