@@ -342,14 +342,14 @@ Partial Public Class frmMain
             End If
 
             If intSelectStepNumber = 4 Then  '選択されているStep番号が[インストール開始(4)]なら
-                Dim blnOneFlg As Boolean = False
+                Dim blnManualInstall As Boolean = False
 
-                ' SetListViewStep4 sets blnOneFlg by reference. On failure, False keeps the
+                ' SetListViewStep4 sets blnManualInstall by reference. On failure, False keeps the
                 ' component install button enabled and True hides it. On success, Next opens and
                 ' the install button is disabled.
-                If SetListViewStep4(blnOneFlg) = False Then
+                If SetListViewStep4(blnManualInstall) = False Then
                     cmdNext.Enabled = False
-                    If blnOneFlg = False Then
+                    If blnManualInstall = False Then
                         cmdStartComponent.Enabled = True
                     Else
                         cmdStartComponent.Visible = False
@@ -515,10 +515,10 @@ Partial Public Class frmMain
                     Dialog.Dispose()
                 Else
 
-                    Dim strFile As Object = clsDirectory.App_Directory & "\" & XmlNode_Step4.SelectSingleNode("ListView/Item[@Name='" & strName & "']").Attributes("Id").Value
+                    Dim strFile As String = clsDirectory.App_Directory & "\" & XmlNode_Step4.SelectSingleNode("ListView/Item[@Name='" & strName & "']").Attributes("Id").Value
 
                     'コピー処理
-                    Dim strTempFile As Object
+                    Dim strTempFile As String
                     ' The file named by the item's Id attribute is copied from App_Directory into
                     ' Temp_Directory with .bat added, overwriting any earlier copy. For example,
                     ' Id abc runs as Temp_Directory\abc.bat.
@@ -527,16 +527,16 @@ Partial Public Class frmMain
 
                     'フラグ 
                     Dim blnResult As Boolean = False
-                    Dim strErrMessage As Object = ""
-                    Dim strErrNumber As Object = ""
+                    Dim strErrMessage As String = ""
+                    Dim strErrNumber As String = ""
 
-                    Dim ndNdResult As Xml.XmlNodeList
+                    Dim ndExitCodeList As Xml.XmlNodeList
 
-                    ndNdResult = XmlNode_Step4.SelectNodes("ListView/Item[@Name='" & strName & "']/ExitCode")
+                    ndExitCodeList = XmlNode_Step4.SelectNodes("ListView/Item[@Name='" & strName & "']/ExitCode")
 
                     ' The item's ExitCode nodes go to CmdFileProcessStart. blnResult True is
                     ' treated as a reboot request, and the form closes after the message.
-                    If clsPs.CmdFileProcessStart(strTempFile, ProcessWindowStyle.Hidden, ndNdResult, blnResult, strErrMessage, strErrNumber) = True Then
+                    If clsPs.CmdFileProcessStart(strTempFile, ProcessWindowStyle.Hidden, ndExitCodeList, blnResult, strErrMessage, strErrNumber) = True Then
                         clsFm.MessageShowInfo(strName & " のインストールが完了しました。", "正常完了")
 
                         If blnResult = True Then
@@ -554,8 +554,8 @@ Partial Public Class frmMain
                 End If
 
                 ' The component list is reloaded whichever path ran and whatever the result.
-                Dim blnOneFlg As Boolean = False
-                SetListViewStep4(blnOneFlg)
+                Dim blnManualInstall As Boolean = False
+                SetListViewStep4(blnManualInstall)
 
             End If
 
@@ -865,8 +865,7 @@ Partial Public Class frmMain
             ' Rows are unselected as soon as they are selected, so the list stays display-only.
             If Me.lvwPcComposition.SelectedIndices.Count > 0 Then
 
-                Dim strIndex As String = Me.lvwPcComposition.SelectedIndices.Item(0).ToString
-                Dim intIndex As Integer = Integer.Parse(strIndex)
+                Dim intIndex As Integer = Me.lvwPcComposition.SelectedIndices.Item(0)
 
                 'インデックスを取得し行の選択を解除
                 Me.lvwPcComposition.Items(intIndex).Selected = False
@@ -883,8 +882,7 @@ Partial Public Class frmMain
         Try
             If Me.lvwComponent.SelectedIndices.Count > 0 Then
 
-                Dim strIndex As String = Me.lvwComponent.SelectedIndices.Item(0).ToString
-                Dim intIndex As Integer = Integer.Parse(strIndex)
+                Dim intIndex As Integer = Me.lvwComponent.SelectedIndices.Item(0)
 
                 'インデックスを取得し行の選択を解除
                 Me.lvwComponent.Items(intIndex).Selected = False
@@ -902,8 +900,7 @@ Partial Public Class frmMain
 
             If Me.lvwProgress.SelectedIndices.Count > 0 Then
 
-                Dim strIndex As String = Me.lvwProgress.SelectedIndices.Item(0).ToString
-                Dim intIndex As Integer = Integer.Parse(strIndex)
+                Dim intIndex As Integer = Me.lvwProgress.SelectedIndices.Item(0)
 
                 'インデックスを取得し行の選択を解除
                 Me.lvwProgress.Items(intIndex).Selected = False
@@ -1022,21 +1019,21 @@ Partial Public Class frmMain
         dictVariableList.Add("%SQLServerInstallPath%", txtSQLSetupPath.Text)
 
         'SQLServerインスタンス名
-        Dim ss As String = ""
+        Dim strSetInstanceName As String = ""
         If pnlSelectInstance.Visible = True Then
             If cmbInstance.Items.Count <> 0 Then
                 ' The instance name is the part after the first '$'. For example, SVC$INST gives
                 ' INST, A$B$C gives B, and a value without '$' leaves the name empty.
                 If cmbInstance.SelectedValue.ToString.Split("$"c).Length > 1 Then
-                    ss = cmbInstance.SelectedValue.ToString.Split("$"c)(1)
+                    strSetInstanceName = cmbInstance.SelectedValue.ToString.Split("$"c)(1)
                 End If
             End If
         Else
             ' When the selection panel is hidden, the fixed instance name is used.
-            ss = strSQLServerInstanceName
+            strSetInstanceName = strSQLServerInstanceName
         End If
         dictVariableList.Remove("%SetInstanceName%")
-        dictVariableList.Add("%SetInstanceName%", ss)
+        dictVariableList.Add("%SetInstanceName%", strSetInstanceName)
 
     End Sub
 
