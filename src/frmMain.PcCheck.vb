@@ -26,36 +26,36 @@ Partial Public Class frmMain
         ' label highlighted.
         If intSelectStepNumber = 1 Then
             Color = Color.FromName(XmlNode_Step1.Attributes("BackColor").Value)
-            clsPs.PanelControlDock(pnlStep1, "5", Color)
+            clsPs.PanelControlDock(pnlStep1, DockStyle.Fill, Color)
             clsPs.SelectLabel(lblStep1Menu, 11)
             clsPs.ResetLabel(lblStep2Menu, 11)
         ElseIf intSelectStepNumber = 2 Then
             Color = Color.FromName(XmlNode_Step1.Attributes("BackColor").Value)
-            clsPs.PanelControlDock(pnlStep2, "5", Color)
+            clsPs.PanelControlDock(pnlStep2, DockStyle.Fill, Color)
             clsPs.SelectLabel(lblStep2Menu, 11)
             clsPs.ResetLabel(lblStep1Menu, 11)
             clsPs.ResetLabel(lblStep3Menu, 11)
         ElseIf intSelectStepNumber = 3 Then
             Color = Color.FromName(XmlNode_Step1.Attributes("BackColor").Value)
-            clsPs.PanelControlDock(pnlStep3, "5", Color)
+            clsPs.PanelControlDock(pnlStep3, DockStyle.Fill, Color)
             clsPs.SelectLabel(lblStep3Menu, 11)
             clsPs.ResetLabel(lblStep2Menu, 11)
             clsPs.ResetLabel(lblStep4Menu, 11)
         ElseIf intSelectStepNumber = 4 Then
             Color = Color.FromName(XmlNode_Step1.Attributes("BackColor").Value)
-            clsPs.PanelControlDock(pnlStep4, "5", Color)
+            clsPs.PanelControlDock(pnlStep4, DockStyle.Fill, Color)
             clsPs.SelectLabel(lblStep4Menu, 11)
             clsPs.ResetLabel(lblStep3Menu, 11)
             clsPs.ResetLabel(lblStep5Menu, 11)
         ElseIf intSelectStepNumber = 5 Then
             Color = Color.FromName(XmlNode_Step1.Attributes("BackColor").Value)
-            clsPs.PanelControlDock(pnlStep5, "5", Color)
+            clsPs.PanelControlDock(pnlStep5, DockStyle.Fill, Color)
             clsPs.SelectLabel(lblStep5Menu, 11)
             clsPs.ResetLabel(lblStep4Menu, 11)
             clsPs.ResetLabel(lblStep6Menu, 11)
         ElseIf intSelectStepNumber = 6 Then
             Color = Color.FromName(XmlNode_Step1.Attributes("BackColor").Value)
-            clsPs.PanelControlDock(pnlStep6, "5", Color)
+            clsPs.PanelControlDock(pnlStep6, DockStyle.Fill, Color)
             clsPs.SelectLabel(lblStep6Menu, 11)
             clsPs.ResetLabel(lblStep5Menu, 11)
             ' Reaching the last step clears the change flag.
@@ -162,8 +162,8 @@ Partial Public Class frmMain
                 ' entry ends the loop.
                 If TmpValue.IndexOf("@") > -1 Then
                     Dim TmpValue2 As String() = TmpValue.Split("@"c)
-                    Dim OsName As String = TmpValue2(0).ToString
-                    Dim OsVersion As Double = Double.Parse(TmpValue2(1).ToString.Replace("SP", ""))
+                    Dim OsName As String = TmpValue2(0)
+                    Dim OsVersion As Double = Double.Parse(TmpValue2(1).Replace("SP", ""))
                     Dim ServicePack As Double = 0
                     If clsGlobal.MyServicePackVersion <> "" Then
                         ServicePack = Double.Parse(clsGlobal.MyServicePackVersion.Replace("SP", ""))
@@ -202,8 +202,8 @@ Partial Public Class frmMain
 
                 Dim TmpValue() As String = TargetValue.Split("@"c)
 
-                Dim TargetValue1 As Double = Double.Parse(TmpValue(0).ToString)
-                Dim TargetValue2 As Double = Double.Parse(TmpValue(1).ToString)
+                Dim TargetValue1 As Double = Double.Parse(TmpValue(0))
+                Dim TargetValue2 As Double = Double.Parse(TmpValue(1))
 
                 GetValue = GetValue * 10
                 GetValue = GetValue / 10
@@ -247,8 +247,8 @@ Partial Public Class frmMain
 
                 Dim TmpValue() As String = TargetValue.Split("@"c)
 
-                Dim TargetValue1 As Double = Double.Parse(TmpValue(0).ToString)
-                Dim TargetValue2 As Double = Double.Parse(TmpValue(1).ToString)
+                Dim TargetValue1 As Double = Double.Parse(TmpValue(0))
+                Dim TargetValue2 As Double = Double.Parse(TmpValue(1))
 
                 If GetValue >= TargetValue1 Then
                     blnOK = True
@@ -290,8 +290,8 @@ Partial Public Class frmMain
 
                 Dim TmpValue() As String = TargetValue.Split("@"c)
 
-                Dim TargetValue1 As Double = Double.Parse(TmpValue(0).ToString)
-                Dim TargetValue2 As Double = Double.Parse(TmpValue(1).ToString)
+                Dim TargetValue1 As Double = Double.Parse(TmpValue(0))
+                Dim TargetValue2 As Double = Double.Parse(TmpValue(1))
 
                 If GetValue >= TargetValue1 Then
                     blnOK = True
@@ -327,8 +327,8 @@ Partial Public Class frmMain
 
                 Dim TmpValue() As String = TargetValue.Split("@"c)
 
-                Dim TargetValue1 As Double = Double.Parse(TmpValue(0).ToString)
-                Dim TargetValue2 As Double = Double.Parse(TmpValue(1).ToString)
+                Dim TargetValue1 As Double = Double.Parse(TmpValue(0))
+                Dim TargetValue2 As Double = Double.Parse(TmpValue(1))
 
                 If GetValue >= TargetValue1 Then
                     blnOK = True
@@ -356,7 +356,7 @@ Partial Public Class frmMain
         ElseIf Type = "WindowsInstaller" Then
             'WindowsInstaller
 
-            Dim TargetValue35 As Double = Double.Parse(TargetValue)
+            Dim TargetInstallerVersion As Double = Double.Parse(TargetValue)
             Dim GetWindowsInstallerVersion As Double = clsPs.GetWindowsInstallerVersion()
 
             Dim DotNum As String = GetWindowsInstallerVersion.ToString '出力用
@@ -371,7 +371,7 @@ Partial Public Class frmMain
                 RefValue = "WindowsInstallerは、インストールされていません"
             Else
                 RefValue = "WindowsInstaller" & DotNum & "がインストール済みです"
-                If GetWindowsInstallerVersion >= TargetValue35 Then
+                If GetWindowsInstallerVersion >= TargetInstallerVersion Then
                     blnOK = True
                 End If
             End If
@@ -387,15 +387,15 @@ Partial Public Class frmMain
             For Each ValueArray As String() In ReturnList
 
                 ' Entries with an empty version are skipped before Double.Parse.
-                If ValueArray(0).ToString <> "" Then
-                    Dim GetVersion As Double = Double.Parse(ValueArray(0).ToString)
-                    Dim getCategory As Object = ValueArray(2).ToString
+                If ValueArray(0) <> "" Then
+                    Dim GetVersion As Double = Double.Parse(ValueArray(0))
+                    Dim getCategory As String = ValueArray(2)
 
                     ' The version must equal the target exactly; a newer version does not count.
                     ' The category must also equal TargetCategory.
                     If GetVersion = TargetDoubleVersion AndAlso getCategory = TargetCategory Then
                         blnOK = True
-                        RefValue = ".Net Framework" & ValueArray(0).ToString & "は、インストール済みです。"
+                        RefValue = ".Net Framework" & ValueArray(0) & "は、インストール済みです。"
                         Exit For
                     End If
                 End If
@@ -412,14 +412,14 @@ Partial Public Class frmMain
 
             For Each ValueArray As String() In ReturnList
 
-                If ValueArray(0).ToString <> "" Then
-                    Dim GetVersion As Double = Double.Parse(ValueArray(0).ToString)
+                If ValueArray(0) <> "" Then
+                    Dim GetVersion As Double = Double.Parse(ValueArray(0))
 
                     ' This reads the same list as the .NET Framework check. The second field must
                     ' be "JPN_Installed" for the language pack to count.
-                    If GetVersion = TargetDoubleVersion AndAlso ValueArray(1).ToString = "JPN_Installed" Then
+                    If GetVersion = TargetDoubleVersion AndAlso ValueArray(1) = "JPN_Installed" Then
                         blnOK = True
-                        RefValue = ".Net Framework" & ValueArray(0).ToString & "日本語 LanguagePackは、インストール済みです。"
+                        RefValue = ".Net Framework" & ValueArray(0) & "日本語 LanguagePackは、インストール済みです。"
                         Exit For
                     End If
                 End If
@@ -517,8 +517,7 @@ Partial Public Class frmMain
                         If Not ClassName = "" And Not MethodName = "" Then
                             Dim asm As Assembly = dictCustomDllList(ClassName).Asm
                             Dim namespaceName As String = dictCustomDllList(ClassName).Name.Replace(".dll", "")
-                            Dim obj As New Object
-                            obj = asm.CreateInstance(namespaceName + "." + ClassName)
+                            Dim obj As Object = asm.CreateInstance(namespaceName + "." + ClassName)
                             Dim cm As System.Reflection.MethodInfo = obj.GetType.GetMethod(MethodName)
                             strSAPassword = CStr(cm.Invoke(obj, Nothing))
                         End If
@@ -648,7 +647,7 @@ Partial Public Class frmMain
     ''' as passed.
     ''' </summary>
     Private Function SetListViewStep3() As Boolean
-        Dim blnOK As Object = True
+        Dim blnOK As Boolean = True
         lvwPcComposition.Items.Clear()
 
         strInstallPath = txtSetupPath.Text
@@ -770,12 +769,12 @@ Partial Public Class frmMain
                 If TargetValue.IndexOf("@") > -1 Then
                     Dim TmpTargetValue() As String = TargetValue.Split("@"c)
 
-                    Dim Vp As Double = Double.Parse(TmpTargetValue(0).ToString)
+                    Dim RecommendedValue As Double = Double.Parse(TmpTargetValue(0))
 
                     ' The target column shows the recommended value plus one, so "4096@2048"
                     ' displays 4097MB. The value before "@" must be a whole number for
                     ' Integer.Parse.
-                    TargetValue = (Integer.Parse(CStr(Vp)) + 1).ToString & "MB"
+                    TargetValue = (Integer.Parse(CStr(RecommendedValue)) + 1).ToString & "MB"
                 Else
                     TargetValue = (Integer.Parse(TargetValue) + 1).ToString & "MB"
                 End If
@@ -785,15 +784,15 @@ Partial Public Class frmMain
                 ' The recommended MB plus one is truncated to one decimal in GB. For example,
                 ' "10240@5120" gives 10241 / 1024 = 10.0009, shown as 10GB. Thresholds up to 101
                 ' MB truncate to 0 and are shown as 0.1GB.
-                Dim Vp As Double = Double.Parse(TmpTargetValue(0).ToString) + 1
-                Vp = Vp / 1024
-                Vp = Vp * 10
-                Vp = Floor(Vp)
-                Vp = Vp / 10
-                If Vp = 0 Then
+                Dim RecommendedValue As Double = Double.Parse(TmpTargetValue(0)) + 1
+                RecommendedValue = RecommendedValue / 1024
+                RecommendedValue = RecommendedValue * 10
+                RecommendedValue = Floor(RecommendedValue)
+                RecommendedValue = RecommendedValue / 10
+                If RecommendedValue = 0 Then
                     TargetValue = "0.1GB"
                 Else
-                    TargetValue = Vp.ToString & "GB"
+                    TargetValue = RecommendedValue.ToString & "GB"
                 End If
             ElseIf Type = "SQLServerCheck" Then
                 '★SQLServerの警告を追記する
