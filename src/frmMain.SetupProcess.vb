@@ -59,7 +59,7 @@ Partial Public Class frmMain
             Dim strClassName As String
             Dim strMethodName As String
 
-            Dim Wow6432Node_Current As String
+            Dim strCurrentArchitecture As String
 
             ' Each non-comment child of ListView needs Type, Name, TargetValue, TargetCategory,
             ' ExcCategory and a Condition child with Architecture and OS. A missing one throws
@@ -94,8 +94,8 @@ Partial Public Class frmMain
                 '条件分岐
 
                 strArchParameter = node_Condition.Attributes("Architecture").Value.Split(";")
-                Wow6432Node_Current = clsPs.GetArchitecture()
-                blnCheckArchParameter = CheckAddListViewArchitectureItem(strArchParameter, Wow6432Node_Current)
+                strCurrentArchitecture = clsPs.GetArchitecture()
+                blnCheckArchParameter = CheckAddListViewArchitectureItem(strArchParameter, strCurrentArchitecture)
 
                 strOsParameter = node_Condition.Attributes("OS").Value.Split(";")
                 blnCheckOSParameter = CheckAddListViewOsItem(strOsParameter, clsGlobal.MyOsVersionName, clsGlobal.MyServicePackVersion)
@@ -368,13 +368,12 @@ Partial Public Class frmMain
                         Dim strDllName = xmlNode_Shortcut.Attributes("DllName").Value
                         Dim asm As Assembly = dictCustomDllList(strDllName).Asm
                         Dim strNameSpace As String = dictCustomDllList(strDllName).Name.Replace(".dll", "")
-                        Dim classInstance = New Object
-                        classInstance = asm.CreateInstance(strNameSpace + "." + strDllName)
+                        Dim classInstance = asm.CreateInstance(strNameSpace + "." + strDllName)
                         Dim strShortcutMethod As String = xmlNode_Shortcut.Attributes("CreateShortcutMethod").Value
                         Dim t As Type = classInstance.GetType()
-                        Dim prop As MethodInfo = t.GetMethod(strShortcutMethod)
+                        Dim objMethod As MethodInfo = t.GetMethod(strShortcutMethod)
                         '' ショートカットの作成はエラーハンドラーは用意しない値に変更
-                        Dim errMsg As Exception = prop.Invoke(classInstance, New Object() {strInstallPath})
+                        Dim errMsg As Exception = objMethod.Invoke(classInstance, New Object() {strInstallPath})
                     End If
                 End If
 
@@ -742,8 +741,7 @@ Partial Public Class frmMain
                         Dim strErrorProcessDllName = xmlItem.Attributes("ErrorProcessDllName").Value
                         Dim asm As Assembly = dictCustomDllList(strErrorProcessDllName).Asm
                         Dim strNameSpace As String = dictCustomDllList(strErrorProcessDllName).Name.Replace(".dll", "")
-                        Dim classInstance = New Object
-                        classInstance = asm.CreateInstance(strNameSpace + "." + strErrorProcessDllName)
+                        Dim classInstance = asm.CreateInstance(strNameSpace + "." + strErrorProcessDllName)
                         ' Root/Registry/DisplayName must exist. The link name defaults to the
                         ' display name when Root/LinkName is absent.
                         Dim strProductName As String = docSettingXml.SelectSingleNode("Root/Registry/DisplayName").InnerText
@@ -754,10 +752,10 @@ Partial Public Class frmMain
                         Dim t As Type = classInstance.GetType()
                         ' ErrorProcess returns an Exception instead of throwing; Nothing means it
                         ' finished.
-                        Dim prop As MethodInfo = t.GetMethod("ErrorProcess")
+                        Dim objMethod As MethodInfo = t.GetMethod("ErrorProcess")
                         '' セットアップのエラーを失わせないため、今回はセットアップエラーを無視して後処理が失敗した場合は
                         ' ユーザーを起こしてあげるという処理に仕込んだ
-                        Dim errMsg As Exception = prop.Invoke(classInstance, New Object() {strProductName, strLinkName})
+                        Dim errMsg As Exception = objMethod.Invoke(classInstance, New Object() {strProductName, strLinkName})
                         If Not errMsg Is Nothing Then
                             ShowMessageForm("セットアップの後エラー処理でエラーが発生しました。", "ErrorProcess", "Warning", errMsg)
                         End If
