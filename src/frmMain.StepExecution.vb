@@ -17,8 +17,8 @@ Partial Public Class frmMain
         ' The component table is keyed from 1, so list row N reads entry N+1. Element 0 is the
         ' item name used to find the step node, and element 1 is its status.
         Dim PDItemList() As String = hasComponentList(ProcessNumber + 1)
-        Dim PDItemName As String = PDItemList(0).ToString
-        Dim PDStatus As String = PDItemList(1).ToString
+        Dim PDItemName As String = PDItemList(0)
+        Dim PDStatus As String = PDItemList(1)
 
         XmlDocumentNode = XmlNode_Step4.SelectSingleNode("ListView/Item[@Name='" + PDItemName + "']")
 
@@ -49,13 +49,13 @@ Partial Public Class frmMain
                 End If
             End If
             Dim endTime As DateTime = DateTime.Now
-            Dim sEndsTime As TimeSpan = endTime - startTime
+            Dim tsWorkingTime As TimeSpan = endTime - startTime
 
             Item.SubItems.Item(4).Text = startTime.ToString("yyyy/MM/dd HH:mm:ss")
             Item.SubItems.Item(5).Text = endTime.ToString("yyyy/MM/dd HH:mm:ss")
             ' The "#" placeholders print no digit for zero, so a step under half a second shows
             ' only "秒".
-            Item.SubItems.Item(6).Text = sEndsTime.TotalSeconds.ToString("######") + "秒"
+            Item.SubItems.Item(6).Text = tsWorkingTime.TotalSeconds.ToString("######") + "秒"
 
             ' A reboot request is only ever latched on here, never cleared, so it carries over to
             ' later steps.
@@ -107,8 +107,8 @@ Partial Public Class frmMain
     ''' </summary>
     Public Sub StepExecution(ByVal ProcessNd As XmlNode, ByRef blnReboot As Boolean)
 
-        Dim strFilepath
-        Dim strCommand
+        Dim strFilepath As String
+        Dim strCommand As String
 
         Dim blnZipDevelopment As Boolean
 
@@ -152,11 +152,10 @@ Partial Public Class frmMain
 
                 Dim CustomDLLInstNm = strExcCategory
 
-                Dim strDllPath As [Assembly] = dictCustomDllList.Item(CustomDLLInstNm).Asm
+                Dim asmDll As [Assembly] = dictCustomDllList.Item(CustomDLLInstNm).Asm
                 Dim strDllName As String = dictCustomDllList.Item(CustomDLLInstNm).Name.Replace(".dll", "")
 
-                Dim newObject = New Object()
-                newObject = strDllPath.CreateInstance(strDllName + "." + CustomDLLInstNm)
+                Dim newObject = asmDll.CreateInstance(strDllName + "." + CustomDLLInstNm)
                 Dim newMethod As MethodInfo = newObject.[GetType]().GetMethod(strId)
                 If strId = "SQLServerConnectionCheck" Then
                     Dim strConString As String
@@ -287,12 +286,10 @@ Partial Public Class frmMain
                 Else
                     Dim CustomDLLInstNm = strExcCategory
 
-                    Dim strDllPath As [Assembly] = dictCustomDllList.Item(CustomDLLInstNm).Asm
+                    Dim asmDll As [Assembly] = dictCustomDllList.Item(CustomDLLInstNm).Asm
                     Dim strDllName As String = dictCustomDllList.Item(CustomDLLInstNm).Name.Replace(".dll", "")
 
-                    Dim newObject = New Object()
-
-                    newObject = strDllPath.CreateInstance(strDllName + "." + CustomDLLInstNm)
+                    Dim newObject = asmDll.CreateInstance(strDllName + "." + CustomDLLInstNm)
 
                     Dim newMethod As MethodInfo = newObject.[GetType]().GetMethod(strId)
 
@@ -326,31 +323,31 @@ Partial Public Class frmMain
                         If strTarget <> "" And strDisplayVersion <> "" Then
                             ' Both versions need at least three dot-separated numeric parts. Fewer
                             ' parts throw, and the Catch closes the form.
-                            Dim arrOsNow As String() = strDisplayVersion.Split(".")
+                            Dim arrDisplayVersion As String() = strDisplayVersion.Split(".")
 
-                            Dim intOSVersionMajor As Integer = Integer.Parse(arrOsNow(0).ToString)
-                            Dim intOSVersionMinor As Integer = Integer.Parse(arrOsNow(1).ToString)
-                            Dim intOSVersionBuild As Integer = Integer.Parse(arrOsNow(2).ToString)
+                            Dim intDisplayVersionMajor As Integer = Integer.Parse(arrDisplayVersion(0))
+                            Dim intDisplayVersionMinor As Integer = Integer.Parse(arrDisplayVersion(1))
+                            Dim intDisplayVersionBuild As Integer = Integer.Parse(arrDisplayVersion(2))
 
                             Dim arrNumber As String() = strTarget.Split(".")
 
-                            Dim intMajor As Integer = Integer.Parse(arrNumber(0).ToString)
-                            Dim intMinor As Integer = Integer.Parse(arrNumber(1).ToString)
-                            Dim intBuild As Integer = Integer.Parse(arrNumber(2).ToString)
+                            Dim intMajor As Integer = Integer.Parse(arrNumber(0))
+                            Dim intMinor As Integer = Integer.Parse(arrNumber(1))
+                            Dim intBuild As Integer = Integer.Parse(arrNumber(2))
 
                             Dim strIsMax As String = "Equal"
 
-                            If intMajor < intOSVersionMajor Then
+                            If intMajor < intDisplayVersionMajor Then
                                 strIsMax = "Old"
-                            ElseIf intMajor > intOSVersionMajor Then
+                            ElseIf intMajor > intDisplayVersionMajor Then
                                 strIsMax = "New"
-                            ElseIf intMinor < intOSVersionMinor Then
+                            ElseIf intMinor < intDisplayVersionMinor Then
                                 strIsMax = "Old"
-                            ElseIf intMinor > intOSVersionMinor Then
+                            ElseIf intMinor > intDisplayVersionMinor Then
                                 strIsMax = "New"
-                            ElseIf intBuild < intOSVersionBuild Then
+                            ElseIf intBuild < intDisplayVersionBuild Then
                                 strIsMax = "Old"
-                            ElseIf intBuild > intOSVersionBuild Then
+                            ElseIf intBuild > intDisplayVersionBuild Then
                                 strIsMax = "New"
                             End If
 
@@ -368,11 +365,10 @@ Partial Public Class frmMain
 
                     Dim CustomDLLInstNm = strExcCategory
 
-                    Dim strDllPath As [Assembly] = dictCustomDllList.Item(CustomDLLInstNm).Asm
+                    Dim asmDll As [Assembly] = dictCustomDllList.Item(CustomDLLInstNm).Asm
                     Dim strDllName As String = dictCustomDllList.Item(CustomDLLInstNm).Name.Replace(".dll", "")
 
-                    Dim newObject = New Object()
-                    newObject = strDllPath.CreateInstance(strDllName + "." + CustomDLLInstNm)
+                    Dim newObject = asmDll.CreateInstance(strDllName + "." + CustomDLLInstNm)
                     Dim newMethod As MethodInfo
 
                     ' 指定のActionAppパスを得る
@@ -449,11 +445,10 @@ Partial Public Class frmMain
                     ' Here the DLL comes from the DllName attribute, not from ExcCategory.
                     Dim strCustomDLLInstNm = ProcessNd.Attributes("DllName").Value
 
-                    Dim strDllPath As [Assembly] = dictCustomDllList.Item(strCustomDLLInstNm).Asm
+                    Dim asmDll As [Assembly] = dictCustomDllList.Item(strCustomDLLInstNm).Asm
                     Dim strDllName As String = dictCustomDllList.Item(strCustomDLLInstNm).Name.Replace(".dll", "")
 
-                    Dim newObject = New Object()
-                    newObject = strDllPath.CreateInstance(strDllName + "." + strCustomDLLInstNm)
+                    Dim newObject = asmDll.CreateInstance(strDllName + "." + strCustomDLLInstNm)
                     Dim newMethod As MethodInfo = newObject.[GetType]().GetMethod("GetSQLServerPassword")
 
                     Dim strSQLServerConPassword = newMethod.Invoke(newObject, Nothing)
@@ -482,11 +477,10 @@ Partial Public Class frmMain
                                 If blnSuccess = True Then
                                     Dim strCustomDLLInstNm As String = ProcessNd.Attributes("DllName").Value
 
-                                    Dim strDllPath As [Assembly] = dictCustomDllList.Item(strCustomDLLInstNm).Asm
+                                    Dim asmDll As [Assembly] = dictCustomDllList.Item(strCustomDLLInstNm).Asm
                                     Dim strDllName As String = dictCustomDllList.Item(strCustomDLLInstNm).Name.Replace(".dll", "")
 
-                                    Dim newObject = New Object()
-                                    newObject = strDllPath.CreateInstance(strDllName + "." + strCustomDLLInstNm)
+                                    Dim newObject = asmDll.CreateInstance(strDllName + "." + strCustomDLLInstNm)
                                     Dim newMethod As MethodInfo = newObject.[GetType]().GetMethod("SQLServerServiceCheck")
 
                                     ' SQLServerのサービスのチェック
@@ -604,12 +598,12 @@ Partial Public Class frmMain
             ' 2. No service pack counts as 0, as in TargetValueCheck's OS rule.
             If CheckItem.IndexOf("@") > -1 Then
                 Dim arrCheckItem As String() = CheckItem.Split("@")
-                Dim strTargetOS As String = arrCheckItem(0).ToString
-                Dim strTargetVer As Double = Double.Parse(arrCheckItem(1).ToString.Replace("SP", ""))
+                Dim strTargetOS As String = arrCheckItem(0)
+                Dim dblTargetVer As Double = Double.Parse(arrCheckItem(1).Replace("SP", ""))
 
-                Dim strOSVer As Double = If(TargetValue2 = "", 0, Double.Parse(TargetValue2.Replace("SP", "")))
+                Dim dblOSVer As Double = If(TargetValue2 = "", 0, Double.Parse(TargetValue2.Replace("SP", "")))
 
-                If strTargetOS = TargetValue1 And strTargetVer >= strOSVer Then
+                If strTargetOS = TargetValue1 And dblTargetVer >= dblOSVer Then
                     blnResult = True
                     Exit For
                 End If
