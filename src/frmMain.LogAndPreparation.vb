@@ -193,20 +193,19 @@ Partial Public Class frmMain
 
                 dt_SVC.Columns.Add("Id", GetType(String))
                 dt_SVC.Columns.Add("Name", GetType(String))
-                row = dt_SVC.NewRow
 
                 '---レジストリからインストールされているSQLServerのインスタンス一覧を取得
                 lstSQLServerInstances = clsPs.GetServiceList("MSSQL$")
 
                 For Each SqlInstance In lstSQLServerInstances
                     row = dt_SVC.NewRow
-                    row("Id") = SqlInstance(0).ToString
-                    row("Name") = SqlInstance(1).ToString
+                    row("Id") = SqlInstance(0)
+                    row("Name") = SqlInstance(1)
 
                     ' The instance name is the text after "$" in the service name;
                     ' "MSSQL$SQLEXPRESS" gives "SQLEXPRESS". A name with no "$" throws here and
                     ' ends in the Catch below.
-                    strInstanceName = SqlInstance(0).ToString().Split("$"c)(1).ToString
+                    strInstanceName = SqlInstance(0).Split("$"c)(1)
                     ' An empty allow-list leaves the combo box with no instances.
                     If lstSelectableInstanceList.Count > 0 Then
                         If lstSelectableInstanceList.Contains(strInstanceName) Then
@@ -368,13 +367,11 @@ Partial Public Class frmMain
     ''' <returns>True　成功、False　失敗</returns>
     Private Function BackupMasterFile() As Boolean
 
-        Dim blnResult As Boolean
-
         ' Without a SetMasterFile node, or with empty text, nothing is backed up and True is
         ' returned.
-        Dim xsn_FrontProcess As XmlNode = XmlNode_Step5.SelectSingleNode("SetMasterFile")
-        If xsn_FrontProcess IsNot Nothing Then
-            If xsn_FrontProcess.InnerText <> "" Then
+        Dim xsn_SetMasterFile As XmlNode = XmlNode_Step5.SelectSingleNode("SetMasterFile")
+        If xsn_SetMasterFile IsNot Nothing Then
+            If xsn_SetMasterFile.InnerText <> "" Then
 
                 '---Settingファイルに記述されたバックアップファイルリストのスプリット
                 Dim tmpArray As String()
@@ -385,7 +382,7 @@ Partial Public Class frmMain
                     ' Entries are file names relative to strInstallPath, separated by ";". A
                     ' trailing ";" yields an empty entry whose path ends in "\". File.Exists
                     ' rejects that path, so the entry is skipped.
-                    tmpArray = xsn_FrontProcess.InnerText.Split(";"c)
+                    tmpArray = xsn_SetMasterFile.InnerText.Split(";"c)
                     '---SetupToolのセットアップ先フォルダにmasterファイルのバックアップを作成する
                     For Each tmpFileName In tmpArray
                         tmpPath = strInstallPath & "\" & tmpFileName
@@ -418,18 +415,15 @@ Partial Public Class frmMain
         If xsn_FrontProcess IsNot Nothing Then
             If xsn_FrontProcess.InnerText <> "" Then
 
-                Dim strResult As String
-                Dim blnResult As Boolean
                 Dim strConnectionString As String
 
                 '---前処理を行うモジュールのインスタンスを生成
                 Dim myAsm As Assembly = dictCustomDllList(xsn_FrontProcess.InnerText).Asm
-                Dim strBefore_ClassName As String = dictCustomDllList(xsn_FrontProcess.InnerText).Name.Replace(".dll", "")
+                Dim strNameSpace As String = dictCustomDllList(xsn_FrontProcess.InnerText).Name.Replace(".dll", "")
 
-                Dim objInstance As Object = New Object
                 ' The type name is the DLL file name without ".dll", then a dot, then the
                 ' FrontProcess text. For "Pre.dll" and "Step" it is "Pre.Step".
-                objInstance = myAsm.CreateInstance(strBefore_ClassName & "." + xsn_FrontProcess.InnerText)
+                Dim objInstance As Object = myAsm.CreateInstance(strNameSpace & "." + xsn_FrontProcess.InnerText)
                 Dim retsql As Integer = 0
                 Dim MethodException As Exception = Nothing
 
