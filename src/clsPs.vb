@@ -110,7 +110,6 @@ Public Class clsPs
             Next
         Catch ex As Exception
             ' Every error is swallowed, so a failure here never stops the setup.
-            Dim exp As Exception = ex
         End Try
 
     End Sub
@@ -290,9 +289,6 @@ Public Class clsPs
             strResult = strResult & "Password=" & TargetValue & ";"
 
         Catch ex As Exception
-            Dim MsgStr As String = ""
-            Dim exp As Exception = ex
-            MsgStr = ""
         End Try
 
         Return strResult
@@ -559,12 +555,9 @@ Public Class clsPs
         ' Keys are replaced in dictionary order. If a value contains another key's text, a later
         ' pass replaces it as well.
         For Each kvp As KeyValuePair(Of String, String) In VariableList
-            Dim th1 As Object = kvp.Key
-            Dim th2 As Object = kvp.Value
-
             ' The key is matched as literal, case-sensitive text, so "$(Name)" and "$($Name)" are
             ' separate entries. An empty key makes String.Replace throw.
-            Result = Result.Replace(th1, th2)
+            Result = Result.Replace(kvp.Key, kvp.Value)
 
         Next
         Return Result
@@ -589,7 +582,7 @@ Public Class clsPs
                                                      ByRef blnReboot As Boolean,
                                                      ByRef strErrMessage As String,
                                                      ByRef strErrNumber As String) As Boolean
-        Dim Result As Object = False
+        Dim Result As Boolean = False
         Dim intExitCode As Integer
 
         ' The command file is overwritten on every call and written in Shift_JIS, so commands
@@ -660,7 +653,7 @@ Public Class clsPs
         strErrMessage = strErrorMessage
         strErrNumber = intExitCode.ToString
 
-        Return CBool(Result)
+        Return Result
 
     End Function
 
@@ -682,7 +675,7 @@ Public Class clsPs
                                                      ByRef blnReboot As Boolean,
                                                      ByRef strErrMessage As String,
                                                      ByRef strErrNumber As String) As Boolean
-        Dim Result As Object = False
+        Dim Result As Boolean = False
         Dim intExitCode As Integer = 0
         ' XP has no elevation prompt, so that branch starts the file without the RunAs verb. This
         ' relies on GetOSVersionName having stored the detected name in clsGlobal.
@@ -753,7 +746,7 @@ Public Class clsPs
         blnReboot = blnRebootResult
         strErrMessage = strErrorMessage
         strErrNumber = intExitCode.ToString
-        Return CBool(Result)
+        Return Result
 
     End Function
 
@@ -776,7 +769,7 @@ Public Class clsPs
                                                      ByRef blnReboot As Boolean,
                                                      ByRef strErrMessage As String,
                                                      ByRef strErrNumber As String) As Boolean
-        Dim Result As Object = False
+        Dim Result As Boolean = False
         Dim intExitCode As Integer = 0
         Dim myProcessStartInfo As New System.Diagnostics.ProcessStartInfo
         ' This is the same XP / non-XP split as CmdFileProcessStart; only the non-XP path requests
@@ -864,7 +857,7 @@ Public Class clsPs
         strErrMessage = strErrorMessage
         strErrNumber = intExitCode.ToString
 
-        Return CBool(Result)
+        Return Result
 
     End Function
 
@@ -1200,11 +1193,9 @@ Public Class clsPs
     ''' <remarks></remarks>
     Public Shared Function GetSecurityGroup() As ArrayList
 
-        Dim Result As Object = New ArrayList
+        Dim Result As New ArrayList
         Dim cu As WindowsIdentity = WindowsIdentity.GetCurrent()
         Dim p As New WindowsPrincipal(cu)
-
-        Dim s As String = p.Identity.Name
 
         ' The IsInRole checks use the current token, so under UAC a non-elevated administrator
         ' does not get "Administrator". Role names are added in this fixed order.
@@ -1362,15 +1353,15 @@ Public Class clsPs
     Public Shared Function CheckAboveOsVersion(ByVal MajorNumber As Integer, ByVal MinorNumber As Integer) As Boolean
 
         Dim Result As Boolean = False
-        Dim myOSVERSIONINFOEX As OperatingSystem = Environment.OSVersion
+        Dim myOperatingSystem As OperatingSystem = Environment.OSVersion
 
         ' The check is true when the OS version is greater than or equal to Major.Minor. Example:
         ' (6, 1) is true on 6.1 and 10.0, and false on 6.0.
-        If myOSVERSIONINFOEX.Version.Major > MajorNumber Then
+        If myOperatingSystem.Version.Major > MajorNumber Then
             Result = True
         Else
-            If myOSVERSIONINFOEX.Version.Major = MajorNumber AndAlso
-                myOSVERSIONINFOEX.Version.Minor >= MinorNumber Then
+            If myOperatingSystem.Version.Major = MajorNumber AndAlso
+                myOperatingSystem.Version.Minor >= MinorNumber Then
 
                 Result = True
             End If
@@ -1408,8 +1399,8 @@ Public Class clsPs
 
         ' If WMI returns more than one instance, the values of the last instance are used.
         Dim strArrVersion As String() = Version.Split(".")
-        Dim strMajorVersion As String = strArrVersion(0).ToString
-        Dim strMinorVersion As String = strArrVersion(1).ToString
+        Dim strMajorVersion As String = strArrVersion(0)
+        Dim strMinorVersion As String = strArrVersion(1)
         Dim intMajorVersion As Integer = Integer.Parse(strMajorVersion)
         Dim intMinorVersion As Integer = Integer.Parse(strMinorVersion)
 
@@ -1433,7 +1424,7 @@ Public Class clsPs
     ''' <remarks></remarks>
     Public Shared Sub GetOSVersionName()
         Dim strResult As String = "不明"
-        Dim myOSVERSIONINFOEX As OperatingSystem = Environment.OSVersion
+        Dim myOperatingSystem As OperatingSystem = Environment.OSVersion
         Dim osv As OSVERSIONINFOEX = New OSVERSIONINFOEX
         ' 156 is the size of the extended structure: 148 plus 2+2+2+1+1 bytes for the service
         ' pack, suite and product fields. If the call rejects that size, it is retried with 148 (5
@@ -1472,11 +1463,11 @@ Public Class clsPs
         ' Win32_OperatingSystem.Version has the form "major.minor.build", e.g. "10.0.17763". All
         ' three parts are read, so a shorter string would fail here.
         Dim strArrVersion As String() = Version.Split(".")
-        Dim strMajorVersion As String = strArrVersion(0).ToString
-        Dim strMinorVersion As String = strArrVersion(1).ToString
-        Dim strBuildNumber As String = strArrVersion(2).ToString
+        Dim strMajorVersion As String = strArrVersion(0)
+        Dim strMinorVersion As String = strArrVersion(1)
+        Dim strBuildNumber As String = strArrVersion(2)
 
-        If myOSVERSIONINFOEX.Platform = PlatformID.Win32NT Then
+        If myOperatingSystem.Platform = PlatformID.Win32NT Then
 
             ' The WMI version string decides the 10.x and 6.3 cases. Environment.OSVersion can
             ' report 6.2 on those systems for processes without a compatibility manifest.
@@ -1494,41 +1485,41 @@ Public Class clsPs
                 Else
                     strResult = "WindowsServer2012R2"
                 End If
-            ElseIf myOSVERSIONINFOEX.Version.Major = 6 Then
+            ElseIf myOperatingSystem.Version.Major = 6 Then
 
-                If myOSVERSIONINFOEX.Version.Minor = 0 Then
+                If myOperatingSystem.Version.Minor = 0 Then
                     If osv.wProductType = VER_NT_WORKSTATION Then
                         strResult = "WindowsVista"
                     Else
                         strResult = "WindowsServer2008"
                     End If
 
-                ElseIf myOSVERSIONINFOEX.Version.Minor = 1 Then
+                ElseIf myOperatingSystem.Version.Minor = 1 Then
                     If osv.wProductType = VER_NT_WORKSTATION Then
                         strResult = "Windows7"
                     Else
                         strResult = "WindowsServer2008R2"
                     End If
 
-                ElseIf myOSVERSIONINFOEX.Version.Minor = 2 Then
+                ElseIf myOperatingSystem.Version.Minor = 2 Then
                     If osv.wProductType = VER_NT_WORKSTATION Then
                         strResult = "Windows8"
                     Else
                         strResult = "WindowsServer2012"
                     End If
-                ElseIf myOSVERSIONINFOEX.Version.Minor = 3 Then
+                ElseIf myOperatingSystem.Version.Minor = 3 Then
                     If osv.wProductType = VER_NT_WORKSTATION Then
                         strResult = "Windows8.1"
                     Else
                         strResult = "WindowsServer2012R2"
                     End If
                 End If
-            ElseIf myOSVERSIONINFOEX.Version.Major = 5 Then
-                If myOSVERSIONINFOEX.Version.Minor = 0 Then
+            ElseIf myOperatingSystem.Version.Major = 5 Then
+                If myOperatingSystem.Version.Minor = 0 Then
                     strResult = "Windows2000"
-                ElseIf myOSVERSIONINFOEX.Version.Minor = 1 Then
+                ElseIf myOperatingSystem.Version.Minor = 1 Then
                     strResult = "WindowsXP"
-                ElseIf myOSVERSIONINFOEX.Version.Minor = 2 Then
+                ElseIf myOperatingSystem.Version.Minor = 2 Then
                     ' Any nonzero return from GetSystemMetrics counts as True, meaning the system
                     ' reports itself as Server 2003 R2.
                     If GetSystemMetrics(SM_SERVERR2) Then
@@ -1546,7 +1537,7 @@ Public Class clsPs
                 End If
             End If
         Else
-            If myOSVERSIONINFOEX.Platform = PlatformID.Win32Windows Then
+            If myOperatingSystem.Platform = PlatformID.Win32Windows Then
                 strResult = "Win32windows"
             End If
         End If
