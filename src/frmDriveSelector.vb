@@ -53,8 +53,8 @@ Public Class frmDriveSelector
                 Dim strline As String = "@echo off" & vbCrLf & "Dism /online /enable-feature /featurename:NetFx3 /All /Source:""" & foldername & "Sources\sxs"" /LimitAccess"
 
                 Dim blnRestart As Boolean = False               'Bat実行後、再起動を行うかどうか
-                Dim stdErr_err As Object = ""                   'エラーオブジェクト
-                Dim stdErr_ers As Object = ""                   'エラーオブジェクト
+                Dim strErrMessage As String = ""                'エラーメッセージ
+                Dim strErrNumber As String = ""                 'エラー番号
 
                 ' The folder checked here is the same folder passed to Dism as /Source, so Dism
                 ' runs only when its source exists.
@@ -74,7 +74,7 @@ Public Class frmDriveSelector
                     Call clsFm.MessageShowWarning(strmsg, "確認")
                 Else
                     'bat処理の実行
-                    Dim blnResult As Boolean = clsPs.CmdFileWriteProcessStart(batpath, strline, Diagnostics.ProcessWindowStyle.Normal, NdList, blnRestart, stdErr_err, stdErr_ers)
+                    Dim blnResult As Boolean = clsPs.CmdFileWriteProcessStart(batpath, strline, Diagnostics.ProcessWindowStyle.Normal, NdList, blnRestart, strErrMessage, strErrNumber)
 
                     If blnResult = True Then
                         ' blnRestart is set by CmdFileWriteProcessStart from the command's result.
@@ -87,9 +87,9 @@ Public Class frmDriveSelector
                             Application.Exit()
                         End If
                     Else
-                        ' stdErr_ers and stdErr_err are filled by CmdFileWriteProcessStart and
+                        ' strErrNumber and strErrMessage are filled by CmdFileWriteProcessStart and
                         ' shown as the error number and the error text.
-                        Call clsFm.MessageShowError(".Net Framework3.5のインストールの途中でエラーが発生しました。エラー内容を確認してください。" & vbCrLf & "【エラー番号 " & stdErr_ers & "】" & vbCrLf & stdErr_err, "失敗")
+                        Call clsFm.MessageShowError(".Net Framework3.5のインストールの途中でエラーが発生しました。エラー内容を確認してください。" & vbCrLf & "【エラー番号 " & strErrNumber & "】" & vbCrLf & strErrMessage, "失敗")
                         ' blnSuccess starts True and is cleared only here, so closing the dialog
                         ' without a failed run leaves it True.
                         blnSuccess = False
@@ -128,7 +128,7 @@ Public Class frmDriveSelector
             'コンボボックスの内容を作成
             Dim tbl As New DataTable
             tbl.Columns.Add("Id", GetType(String))
-            tbl.Columns.Add("Name", String.Empty.GetType())
+            tbl.Columns.Add("Name", GetType(String))
             ' The blank first row means "no drive". Selecting it disables Start, and Shown selects
             ' it by default.
             Dim dr As DataRow = tbl.NewRow
