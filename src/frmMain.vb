@@ -125,25 +125,25 @@ Partial Public Class frmMain
     ''' セットアップ全体が成功したか否か
     ''' </summary>
     ''' <remarks></remarks>
-    Private blnAllSetupSuccess = True
+    Private blnAllSetupSuccess As Boolean = True
 
     ''' <summary>
     ''' セットアップ全体の状態
     ''' </summary>
     ''' <remarks></remarks>
-    Private blnSetupComplete = False
+    Private blnSetupComplete As Boolean = False
 
     ''' <summary>
     ''' 処理実行の有無
     ''' </summary>
     ''' <remarks></remarks>
-    Private blnSkip = False
+    Private blnSkip As Boolean = False
 
     ''' <summary>
     ''' 処理が成功したか否か
     ''' </summary>
     ''' <remarks></remarks>
-    Private blnSuccess = True
+    Private blnSuccess As Boolean = True
 
     ''' <summary>
     ''' セットアップ処理のカウンタ
