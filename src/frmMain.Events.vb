@@ -58,18 +58,17 @@ Partial Public Class frmMain
         If blnStartUpFramework35 AndAlso clsPs.CheckAboveOsVersion_SystemManagement(6, 2) Then
             Dim strProductName As String = ".Net Framework"
             Dim strProductVersion As String = "3.5"
-            Dim strCompareSpVersion As String = ""
-            Dim strCompareSpClass As String = ""
+            Dim strClassName As String = ""
+            Dim strMethodName As String = ""
             Dim strResult As String = ""
-            Dim strMessage As String = ""
-            Dim strHasAdmin As String = ""
+            Dim strWarning As String = ""
 
             Dim blnShow As Boolean
 
             'アプリケーションインストール状態確認処理
             blnShow = TargetValueCheck(strProductName, strProductVersion, _
-                                       "", strCompareSpVersion, strCompareSpClass, _
-                                       strResult, strHasAdmin)
+                                       "", strClassName, strMethodName, _
+                                       strResult, strWarning)
             '.net3.5が未インストールなら
             If blnShow = False Then
                 'Net3.5設定画面を表示

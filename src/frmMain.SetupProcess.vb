@@ -103,11 +103,11 @@ Partial Public Class frmMain
                 ' Only rows whose Architecture and OS conditions both match are shown, and intNo
                 ' counts only the shown rows.
                 If blnCheckArchParameter And blnCheckOSParameter Then
-                    Dim strTargetVarietyName As String = ""
+                    Dim strRefValue As String = ""
                     Dim objColor As Color = Color.Red
                     Dim strAdditionalText As String = ""
                     Dim strMessage As String
-                    If TargetValueCheck(strType, strTargetValue, strTargetCategory, strClassName, strMethodName, strTargetVarietyName, Nothing) Then
+                    If TargetValueCheck(strType, strTargetValue, strTargetCategory, strClassName, strMethodName, strRefValue, Nothing) Then
                         'レジストリからターゲットのバージョン取得 成功時（成功＝設定済み）
                         strMessage = "設定済"
                         objColor = Color.Blue

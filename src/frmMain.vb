@@ -77,7 +77,7 @@ Partial Public Class frmMain
     Private dictVariableList As New Dictionary(Of String, String)
 
     ''' <summary>
-    ''' ステップにて、情報が変更されているかどうかを保持するフラグ（未使用）
+    ''' ステップにて、情報が変更されているかどうかを保持するフラグ
     ''' </summary>
     ''' <remarks></remarks>
     Private blnChanged As Boolean = False
