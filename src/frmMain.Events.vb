@@ -5,23 +5,6 @@ Imports System.Data.SqlClient
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-#Region "＜変数定義＞"
-    'Xmlオブジェクトの変数
-
-    '処理中に使用する変数
-
-    ''設定情報XML格納用オブジェクト
-
-    'コンポーネントのシステム再起動確認用
-
-    '置換変数用
-
-    'バージョンUPの場合は「1」
-
-    'Framework35の有無
-
-#End Region
-
     ''' <summary>
     ''' フォーム　表示イベント
     ''' </summary>

@@ -7,10 +7,6 @@ Imports Microsoft.Win32
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-#Region "フィールド"
-
-#End Region
-
 #Region "関数"
 
 #Region "パネル制御"
