@@ -346,7 +346,7 @@ Public Class clsPs
             If blnOutputHeader = True Then
 
                 For Each Column As DataColumn In Dt.Columns
-                    Dim ColumnValue As Object = Column.ColumnName
+                    Dim ColumnName As String = Column.ColumnName
                     If Not strData = "" Then
                         strData = strData & Separator
                     End If
@@ -354,9 +354,9 @@ Public Class clsPs
                     ' Quoting only wraps each field; quotes or separators inside a value are written
                     ' unchanged.
                     If blnDoubleQuotation = True Then
-                        strData = strData + """" & ColumnValue & """"
+                        strData = strData + """" & ColumnName & """"
                     Else
-                        strData = strData + ColumnValue
+                        strData = strData + ColumnName
 
                     End If
                 Next
@@ -367,15 +367,15 @@ Public Class clsPs
             For Each Row As DataRow In Dt.Rows
                 strData = ""
                 For Each Column As DataColumn In Dt.Columns
-                    Dim ColumnValue As Object = Column.ColumnName
+                    Dim ColumnName As String = Column.ColumnName
                     If Not strData = "" Then
                         strData = strData & Separator
 
                     End If
                     If blnDoubleQuotation = True Then
-                        strData = strData + """" & Row.Item(ColumnValue) & """"
+                        strData = strData + """" & Row.Item(ColumnName) & """"
                     Else
-                        strData = strData & Row.Item(ColumnValue)
+                        strData = strData & Row.Item(ColumnName)
 
                     End If
                 Next
@@ -420,16 +420,16 @@ Public Class clsPs
             If blnOutputHeader = True Then
 
                 For Each Column As DataColumn In Dt.Columns
-                    Dim ColumnValue As Object = Column.ColumnName
+                    Dim ColumnName As String = Column.ColumnName
                     If Not strData = "" Then
                         strData = strData & Separator
 
                     End If
 
                     If blnDoubleQuotation = True Then
-                        strData = strData + """" & ColumnValue & """"
+                        strData = strData + """" & ColumnName & """"
                     Else
-                        strData = strData + ColumnValue
+                        strData = strData + ColumnName
                     End If
 
                 Next
@@ -440,7 +440,7 @@ Public Class clsPs
             For Each Row As DataRow In Dt.Rows
                 strData = ""
                 For Each Column As DataColumn In Dt.Columns
-                    Dim ColumnValue As Object = Column.ColumnName
+                    Dim ColumnName As String = Column.ColumnName
 
                     If Not strData = "" Then
                         strData = strData & Separator
@@ -449,9 +449,9 @@ Public Class clsPs
 
                     If blnDoubleQuotation = True Then
                         ' DBNull fields are written as empty text.
-                        strData = strData & """" & Row.Item(ColumnValue).ToString & """"
+                        strData = strData & """" & Row.Item(ColumnName).ToString & """"
                     Else
-                        strData = strData & Row.Item(ColumnValue).ToString
+                        strData = strData & Row.Item(ColumnName).ToString
 
                     End If
 
