@@ -172,7 +172,7 @@ Partial Public Class frmMain
                 End If
                 'ドライブレターのチェック
                 '製品インストール場所の確認処理
-                Dim strDeviceName As String = System.IO.Path.GetPathRoot(txtSetupPath.Text).ToString
+                Dim strDeviceName As String = System.IO.Path.GetPathRoot(txtSetupPath.Text)
                 If CheckDriver(strDeviceName, strProduct_Name) = False Then
                     Exit Sub
                 End If
@@ -183,7 +183,7 @@ Partial Public Class frmMain
                     gpbSQLSetupPath.Enabled = True Then
                     ' The SQL drive and write checks apply only when automatic install is chosen
                     ' and its group is enabled.
-                    Dim strDeviceName_SQL As String = System.IO.Path.GetPathRoot(txtSQLSetupPath.Text).ToString
+                    Dim strDeviceName_SQL As String = System.IO.Path.GetPathRoot(txtSQLSetupPath.Text)
                     If CheckDriver(strDeviceName_SQL, "SQLServer") = False Then
                         Exit Sub
                     End If

@@ -658,7 +658,7 @@ Partial Public Class frmMain
                             ' without "$" are skipped.
                             Dim strIdCode As String() = drv("Id").ToString.Split("$")
                             If strIdCode.Length > 1 Then
-                                Dim strId As String = strIdCode(1).ToString
+                                Dim strId As String = strIdCode(1)
                                 If Not strAutoInstalledInstance = "" Then
                                     If strAutoInstalledInstance = strId Then
                                         intSelectIndex = intCount
