@@ -1261,7 +1261,7 @@ Public Class clsPs
                 FileVersionInfo.GetVersionInfo(strCheckDllPath)
             ' The major and minor parts are packed into tenths. Example: msi.dll 4.5 gives 4 × 10
             ' + 5 = 45, then 4.5. The result is 0 when msi.dll is absent.
-            Result = CInt(objFileVersionInfo.ProductMajorPart * 10 + objFileVersionInfo.ProductMinorPart)
+            Result = objFileVersionInfo.ProductMajorPart * 10 + objFileVersionInfo.ProductMinorPart
             Result = Result / 10
         End If
         Return Result
