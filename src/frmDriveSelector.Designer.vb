@@ -19,7 +19,7 @@ Partial Class frmDriveSelector
     'コード エディターを使って変更しないでください。
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.cmbDriver = New System.Windows.Forms.ComboBox()
+        Me.cmbDrive = New System.Windows.Forms.ComboBox()
         Me.lblDescription1 = New System.Windows.Forms.Label()
         Me.lblDescription2 = New System.Windows.Forms.Label()
         Me.lblTitle = New System.Windows.Forms.Label()
@@ -38,16 +38,16 @@ Partial Class frmDriveSelector
         Me.pnlMedia.SuspendLayout()
         Me.SuspendLayout()
         '
-        'cmbDriver
+        'cmbDrive
         '
-        Me.cmbDriver.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+        Me.cmbDrive.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.cmbDriver.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbDriver.FormattingEnabled = True
-        Me.cmbDriver.Location = New System.Drawing.Point(9, 11)
-        Me.cmbDriver.Name = "cmbDriver"
-        Me.cmbDriver.Size = New System.Drawing.Size(430, 20)
-        Me.cmbDriver.TabIndex = 0
+        Me.cmbDrive.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbDrive.FormattingEnabled = True
+        Me.cmbDrive.Location = New System.Drawing.Point(9, 11)
+        Me.cmbDrive.Name = "cmbDrive"
+        Me.cmbDrive.Size = New System.Drawing.Size(430, 20)
+        Me.cmbDrive.TabIndex = 0
         '
         'lblDescription1
         '
@@ -117,7 +117,7 @@ Partial Class frmDriveSelector
         '
         Me.pnlMedia.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.pnlMedia.Controls.Add(Me.cmbDriver)
+        Me.pnlMedia.Controls.Add(Me.cmbDrive)
         Me.pnlMedia.Location = New System.Drawing.Point(51, 225)
         Me.pnlMedia.Name = "pnlMedia"
         Me.pnlMedia.Size = New System.Drawing.Size(450, 41)
@@ -245,7 +245,7 @@ Partial Class frmDriveSelector
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents cmbDriver As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbDrive As System.Windows.Forms.ComboBox
     Friend WithEvents lblDescription1 As System.Windows.Forms.Label
     Friend WithEvents lblDescription2 As System.Windows.Forms.Label
     Friend WithEvents lblTitle As System.Windows.Forms.Label

@@ -45,7 +45,7 @@ Public Class frmDriveSelector
                 ' In media mode the value is the drive root from the combo box, e.g. "D:\", so
                 ' appending "Sources\sxs" gives "D:\Sources\sxs". This relies on the root ending
                 ' in a backslash.
-                Dim foldername As String = CStr(cmbDriver.SelectedValue)
+                Dim foldername As String = CStr(cmbDrive.SelectedValue)
                 ' In folder mode the typed path itself is the source, with nothing appended.
                 If rgbFile.Checked = True Then foldername = txtSetupPath.Text
 
@@ -123,7 +123,7 @@ Public Class frmDriveSelector
             ' TopMost is held only while loading and is cleared at the end of a successful load.
             Me.TopMost = True
             Me.Text = ".net framework3.5のインストール"
-            cmbDriver.FlatStyle = clsFm.ChangeComboboxFlatStyle(6, 2)
+            cmbDrive.FlatStyle = clsFm.ChangeComboboxFlatStyle(6, 2)
 
             'コンボボックスの内容を作成
             Dim tbl As New DataTable
@@ -148,9 +148,9 @@ Public Class frmDriveSelector
                     tbl.Rows.Add(dr)
                 End If
             Next
-            cmbDriver.DataSource = tbl
-            cmbDriver.DisplayMember = "Name"
-            cmbDriver.ValueMember = "Id"
+            cmbDrive.DataSource = tbl
+            cmbDrive.DisplayMember = "Name"
+            cmbDrive.ValueMember = "Id"
 
             'Option Nodeがある場合、その設定に合わせて
             If docSettingXml.SelectSingleNode("Root/Interface/ButtonColor") IsNot Nothing Then
@@ -202,10 +202,10 @@ Public Class frmDriveSelector
     ''' コンボボックスの内容が変わったときの処理
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub cmbDriver_SelectionChangeCommitted(sender As Object, e As System.EventArgs) Handles cmbDriver.SelectionChangeCommitted
+    Private Sub cmbDriver_SelectionChangeCommitted(sender As Object, e As System.EventArgs) Handles cmbDrive.SelectionChangeCommitted
         Try
             ' Compares against the blank row's empty Id.
-            If cmbDriver.SelectedValue <> "" Then
+            If cmbDrive.SelectedValue <> "" Then
                 cmdStart.Enabled = True
                 cmdStart.Focus()
             Else
@@ -225,7 +225,7 @@ Public Class frmDriveSelector
     Private Sub frmDriveSelector_Shown(sender As Object, e As System.EventArgs) Handles Me.Shown
         ' Setting SelectedIndex in code does not raise SelectionChangeCommitted, so Start keeps
         ' its current enabled state.
-        cmbDriver.SelectedIndex = 0
+        cmbDrive.SelectedIndex = 0
         rgbFile.Checked = True
         cmdCancel.Focus()
     End Sub

@@ -173,7 +173,7 @@ Partial Public Class frmMain
                 'ドライブレターのチェック
                 '製品インストール場所の確認処理
                 Dim strDeviceName As String = System.IO.Path.GetPathRoot(txtSetupPath.Text)
-                If CheckDriver(strDeviceName, strProduct_Name) = False Then
+                If CheckInstallDrive(strDeviceName, strProduct_Name) = False Then
                     Exit Sub
                 End If
 
@@ -184,7 +184,7 @@ Partial Public Class frmMain
                     ' The SQL drive and write checks apply only when automatic install is chosen
                     ' and its group is enabled.
                     Dim strDeviceName_SQL As String = System.IO.Path.GetPathRoot(txtSQLSetupPath.Text)
-                    If CheckDriver(strDeviceName_SQL, "SQLServer") = False Then
+                    If CheckInstallDrive(strDeviceName_SQL, "SQLServer") = False Then
                         Exit Sub
                     End If
                 End If

@@ -621,7 +621,7 @@ Partial Public Class frmMain
     End Function
 
     'SystemDriveのチェック(セットアップが使用するシステムドライブを指定)
-    Private Function CheckDriver(ByVal Setupdrive As String, ByVal AddName As String) As Boolean
+    Private Function CheckInstallDrive(ByVal Setupdrive As String, ByVal AddName As String) As Boolean
         Dim checkdrive As DriveInfo
         Dim blnResult = True
         checkdrive = New DriveInfo(Setupdrive)

@@ -46,7 +46,7 @@ Public Class DotNet35DialogTests
                                                  state.AddRange({dlg.rgbFile.Checked, dlg.pnlPath.Visible, dlg.cmdStart.Enabled})
                                                  dlg.rgbMedia.Checked = True
                                                  ' No optical drive here: only the blank row.
-                                                 state.AddRange({dlg.pnlMedia.Visible, dlg.cmbDriver.Items.Count})
+                                                 state.AddRange({dlg.pnlMedia.Visible, dlg.cmbDrive.Items.Count})
                                                  dlg.rgbFile.Checked = True
                                                  dlg.txtSetupPath.Text = Path.Combine(Wizard.AppDir, "target", "nosuch")
                                                  state.Add(dlg.cmdStart.Enabled)
