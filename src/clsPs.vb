@@ -614,14 +614,14 @@ Public Class clsPs
                     strValue = Nd.Attributes("Value").Value
                 End If
 
-                Dim strRsult As String = ""
+                Dim strResult As String = ""
                 If Not Nd.Attributes("Result") Is Nothing Then
-                    strRsult = Nd.Attributes("Result").Value
+                    strResult = Nd.Attributes("Result").Value
                 End If
 
-                Dim strMesage As String = ""
+                Dim strMessage As String = ""
                 If Not Nd.Attributes("Message") Is Nothing Then
-                    strMesage = Nd.Attributes("Message").Value
+                    strMessage = Nd.Attributes("Message").Value
                 End If
 
                 ' The first node whose Value attribute equals the exit code as text decides the
@@ -631,19 +631,19 @@ Public Class clsPs
                 ' and a node Value="3010" Result="SuccessReboot" give True and blnReboot = True.
                 If intExitCode.ToString = strValue Then
 
-                    If strRsult = "Success" Then
+                    If strResult = "Success" Then
                         Result = True
                         Exit For
                     End If
 
-                    If strRsult = "SuccessReboot" Then
+                    If strResult = "SuccessReboot" Then
                         Result = True
                         blnRebootResult = True
                         Exit For
                     End If
 
                     Result = False
-                    strErrorMessage = strMesage
+                    strErrorMessage = strMessage
                     Exit For
                 End If
             Next
@@ -708,14 +708,14 @@ Public Class clsPs
                     strValue = Nd.Attributes("Value").Value
                 End If
 
-                Dim strRsult As String = ""
+                Dim strResult As String = ""
                 If Not Nd.Attributes("Result") Is Nothing Then
-                    strRsult = Nd.Attributes("Result").Value
+                    strResult = Nd.Attributes("Result").Value
                 End If
 
-                Dim strMesage As String = ""
+                Dim strMessage As String = ""
                 If Not Nd.Attributes("Message") Is Nothing Then
-                    strMesage = Nd.Attributes("Message").Value
+                    strMessage = Nd.Attributes("Message").Value
                 End If
 
                 ' The matching rule is the same as in CmdFileWriteProcessStart. The comparison is
@@ -723,18 +723,18 @@ Public Class clsPs
                 ' codes must be written with the sign, e.g. "-1".
                 If intExitCode.ToString = strValue Then
 
-                    If strRsult = "Success" Then
+                    If strResult = "Success" Then
                         Result = True
                         Exit For
                     End If
 
-                    If strRsult = "SuccessReboot" Then
+                    If strResult = "SuccessReboot" Then
                         Result = True
                         blnRebootResult = True
                         Exit For
                     End If
                     Result = False
-                    strErrorMessage = strMesage
+                    strErrorMessage = strMessage
                     Exit For
                 End If
             Next
@@ -820,33 +820,33 @@ Public Class clsPs
                     strValue = Nd.Attributes("Value").Value
                 End If
 
-                Dim strRsult As String = ""
+                Dim strResult As String = ""
                 If Not Nd.Attributes("Result") Is Nothing Then
-                    strRsult = Nd.Attributes("Result").Value
+                    strResult = Nd.Attributes("Result").Value
                 End If
 
-                Dim strMesage As String = ""
+                Dim strMessage As String = ""
                 If Not Nd.Attributes("Message") Is Nothing Then
-                    strMesage = Nd.Attributes("Message").Value
+                    strMessage = Nd.Attributes("Message").Value
                 End If
 
                 ' The matching rule is the same as the other process starters. Only the first
                 ' matching node counts, so later nodes with the same Value are never read.
                 If intExitCode.ToString = strValue Then
 
-                    If strRsult = "Success" Then
+                    If strResult = "Success" Then
                         Result = True
                         Exit For
                     End If
 
-                    If strRsult = "SuccessReboot" Then
+                    If strResult = "SuccessReboot" Then
                         Result = True
                         blnRebootResult = True
                         Exit For
                     End If
 
                     Result = False
-                    strErrorMessage = strMesage
+                    strErrorMessage = strMessage
                     Exit For
                 End If
             Next
@@ -1633,22 +1633,22 @@ Public Class clsPs
     ''' Color(System.Drawing.Color) の設定をします
     ''' </summary>
     ''' <param name="Type">設定の仕方  Name：色の名前  RGB：カラー値</param>
-    ''' <param name="CollarValue">設定値</param>
+    ''' <param name="ColorValue">設定値</param>
     ''' <returns>設定されたColor</returns>
     ''' <remarks></remarks>
-    Public Shared Function SetColor(ByVal Type As String, ByVal CollarValue As String) As Color
+    Public Shared Function SetColor(ByVal Type As String, ByVal ColorValue As String) As Color
         Dim col As Color = Color.Empty
 
         If Type = "RGB" Then
             ' The "RGB" form expects "R, G, B", e.g. "0, 128, 255"; each part is trimmed and must
             ' be 0 to 255. Any Type other than "RGB" or "Name" returns Color.Empty.
-            Dim ArrCollarValue() As String = CollarValue.Split(",")
-            Dim RValue As Integer = Integer.Parse(ArrCollarValue(0).Trim)
-            Dim GValue As Integer = Integer.Parse(ArrCollarValue(1).Trim)
-            Dim BValue As Integer = Integer.Parse(ArrCollarValue(2).Trim)
+            Dim ArrColorValue() As String = ColorValue.Split(",")
+            Dim RValue As Integer = Integer.Parse(ArrColorValue(0).Trim)
+            Dim GValue As Integer = Integer.Parse(ArrColorValue(1).Trim)
+            Dim BValue As Integer = Integer.Parse(ArrColorValue(2).Trim)
             col = Color.FromArgb(RValue, GValue, BValue)
         ElseIf Type = "Name" Then
-            col = Color.FromName(CollarValue)
+            col = Color.FromName(ColorValue)
         End If
 
         Return col

@@ -32,7 +32,7 @@ Partial Public Class frmMain
             'テーブル構成用番号
             Dim intNo As Integer = 1
 
-            Dim InstallTagetExist As Boolean = False
+            Dim InstallTargetExist As Boolean = False
             'インストール先が存在するか(OSバージョンアップで消すツールは飛ばす)
 
             'メッセージ構成用変数
@@ -98,7 +98,7 @@ Partial Public Class frmMain
                         blnPcComResult = False
                         objColor = Color.Red
                         ' When the 6.2 version check returns False and ExcCategory is CheckOnly,
-                        ' the row asks for a manual install and does not set InstallTagetExist,
+                        ' the row asks for a manual install and does not set InstallTargetExist,
                         ' because this screen cannot install it.
                         If clsPs.CheckAboveOsVersion_SystemManagement(6, 2) = False And strExcCategory = "CheckOnly" Then
                             ' ない場合でチェックのみの場合で8.1を使っている場合
@@ -106,7 +106,7 @@ Partial Public Class frmMain
                         Else
                             ' ない場合で8.1を使っていない場合
                             strAdditionalText = "インストールが必要です"
-                            InstallTagetExist = True
+                            InstallTargetExist = True
                         End If
                     End If
                     Dim objNotActiveColor As Color = Color.White
@@ -133,7 +133,7 @@ Partial Public Class frmMain
 
             ' Tells the caller that no shown row can be installed here. This holds when everything
             ' is installed or every missing item is manual-only.
-            If InstallTagetExist = False Then
+            If InstallTargetExist = False Then
                 ' 画面に表示されているコンポーネントのいずれもインストールが必要でない場合
                 blnManualInstall = True
             End If
@@ -698,9 +698,9 @@ Partial Public Class frmMain
                                 ' means the rollback below can no longer restore it.
                                 Dim strReplaceFileData() As String = xmlNodeSetMasterFile.InnerText.Split(";")
                                 For Each setBackupItem As String In strReplaceFileData
-                                    Dim strAppFildPath As String = clsDirectory.App_Directory & "\" & setBackupItem
+                                    Dim strAppFilePath As String = clsDirectory.App_Directory & "\" & setBackupItem
                                     Dim strDestFilePath As String = strInstallPath & "\" & setBackupItem
-                                    File.Copy(strAppFildPath, strDestFilePath, True)
+                                    File.Copy(strAppFilePath, strDestFilePath, True)
                                     File.Delete(strDestFilePath + ".bak")
                                 Next
                             Catch ex As Exception
@@ -767,11 +767,11 @@ Partial Public Class frmMain
                 End If
             End If
 
-            Dim dateEndtTime As Date = Date.Now
-            Dim tsWorkingTime As TimeSpan = dateEndtTime - dateStartTime
+            Dim dateEndTime As Date = Date.Now
+            Dim tsWorkingTime As TimeSpan = dateEndTime - dateStartTime
             ' Start, end and duration are written only for steps that ran; skipped rows keep "-".
             Item.SubItems(4).Text = dateStartTime.ToString("yyyy/MM/dd HH:mm:ss")
-            Item.SubItems(5).Text = dateEndtTime.ToString("yyyy/MM/dd HH:mm:ss")
+            Item.SubItems(5).Text = dateEndTime.ToString("yyyy/MM/dd HH:mm:ss")
             Item.SubItems(6).Text = tsWorkingTime.TotalSeconds.ToString("######") & "秒"
 
             '再起動の必要がある場合はフラグ設定

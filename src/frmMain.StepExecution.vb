@@ -537,7 +537,7 @@ Partial Public Class frmMain
     End Sub
 
     ' SQLSERVERインストールパスの変更確認
-    Public Function ChengeSQLServerInstallPathArg() As String
+    Public Function ChangeSQLServerInstallPathArg() As String
 
         Dim Path_strResult As String = ""
         Dim xmlNdDefaultPath As XmlNode
@@ -667,9 +667,9 @@ Partial Public Class frmMain
         ' Walks up from the target toward its root and tests the first folder that exists. The
         ' loop runs one more time than there are path segments. For example, "D:\A\B" tries
         ' D:\A\B, then D:\A, then D:\. If no level exists, True is returned without any test.
-        Dim intRoop As Integer = TargetPath.Split("\"c, "/"c).Length
+        Dim intLoop As Integer = TargetPath.Split("\"c, "/"c).Length
 
-        For index As Int32 = 0 To intRoop
+        For index As Int32 = 0 To intLoop
 
             If Directory.Exists(strTargetpath) Then
                 Try

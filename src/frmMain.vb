@@ -97,7 +97,7 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' インストール先ドライブを保持する変数
-    ''' (自動インストール時、SqlServerのインスタンスが存在せず、かつ、"rgbSeletctInstance"がチェックされている時Cドライブ固定とする)
+    ''' (自動インストール時、SqlServerのインスタンスが存在せず、かつ、"rgbSelectInstance"がチェックされている時Cドライブ固定とする)
     ''' </summary>
     ''' <remarks>Const</remarks>
     Private strInstDr As String = "C"
