@@ -202,7 +202,7 @@ Public Class frmDriveSelector
     ''' コンボボックスの内容が変わったときの処理
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub cmbDriver_SelectionChangeCommitted(sender As Object, e As System.EventArgs) Handles cmbDrive.SelectionChangeCommitted
+    Private Sub cmbDrive_SelectionChangeCommitted(sender As Object, e As System.EventArgs) Handles cmbDrive.SelectionChangeCommitted
         Try
             ' Compares against the blank row's empty Id.
             If cmbDrive.SelectedValue <> "" Then
